@@ -1,0 +1,4 @@
+Partial Public Class ExampleForm
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,2 @@
+Partial Class RecordTableSchema
+End Class

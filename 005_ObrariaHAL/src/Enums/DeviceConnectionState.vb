@@ -1,0 +1,27 @@
+Namespace Enums
+  ''' <summary>
+  ''' Stato della connessione
+  ''' </summary>
+  Public Enum DeviceConnectionState
+    ''' <summary>
+    ''' Fase di apertura
+    ''' </summary>
+    Opening
+    ''' <summary>
+    ''' Stato aperto
+    ''' </summary>
+    Opened
+    ''' <summary>
+    ''' Fase di chiusura
+    ''' </summary>
+    Closing
+    ''' <summary>
+    ''' Stato chiuso
+    ''' </summary>
+    Closed
+    ''' <summary>
+    ''' Stato di connessione persa
+    ''' </summary>
+    Lost
+  End Enum
+End Namespace

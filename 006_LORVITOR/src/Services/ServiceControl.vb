@@ -1,0 +1,18 @@
+Namespace Services
+    ''' <summary>Rappresenta richieste di controllo.</summary>
+    Public Enum ServiceControl
+        ''' <summary>
+        ''' Values are the Windows service control codes, numbered from one, not zero.
+        ''' </summary>
+        [Stop] = &H1
+        Pause = &H2
+        [Continue] = &H3
+        Interrogate = &H4
+        Shutdown = &H5
+        ParamChange = &H6
+        NetBindAdd = &H7
+        NetBindRemove = &H8
+        NetBindEnable = &H9
+        NetBindDisable = &HA
+    End Enum
+End Namespace

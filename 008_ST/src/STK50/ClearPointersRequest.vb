@@ -1,0 +1,34 @@
+Namespace STK50
+	''' <summary>
+	''' Richiesta di cancellazione del puntatore alla pagina corrente
+	''' </summary>
+	''' <remarks></remarks>
+	Public Class ClearPointersRequest : Inherits STRequest
+
+		''' <summary>
+		''' Tipo di response associata
+		''' </summary>
+		''' <value></value>
+		''' <returns></returns>
+		''' <remarks></remarks>
+		Public Overrides ReadOnly Property ResponseType() As System.Type
+			Get
+				Return GetType(ACKResponse)
+			End Get
+		End Property
+
+		''' <summary>
+		''' Costruisce una nuova istanza
+		''' </summary>
+		''' <param name="type">Tipo di periferica</param>
+		''' <param name="address">Indirizzo periferica</param>
+		''' <remarks></remarks>
+		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+			' Command letter C with no data. ACKResponse reports success only for one of two fixed
+			' reply forms.
+			MyBase.New(type, address, Asc("C"))
+		End Sub
+
+	End Class
+
+End Namespace

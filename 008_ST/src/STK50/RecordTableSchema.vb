@@ -1,0 +1,4 @@
+Namespace STK50
+Partial Class RecordTableSchema
+End Class
+End Namespace

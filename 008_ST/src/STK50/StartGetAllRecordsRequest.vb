@@ -1,0 +1,30 @@
+Namespace STK50
+	''' <summary>
+	''' Richiesta di avvio lettura di tutte le registrazioni
+	''' </summary>
+	''' <remarks></remarks>
+	Public Class StartGetAllRecordsRequest : Inherits STRequest
+
+		''' <summary>
+		''' Tipo di response associata
+		''' </summary>
+		''' <value></value>
+		''' <returns></returns>
+		''' <remarks></remarks>
+		Public Overrides ReadOnly Property ResponseType() As System.Type
+			Get
+				Return GetType(ACKResponse)
+			End Get
+		End Property
+
+		''' <summary>
+		''' Costruisce una nuova istanza
+		''' </summary>
+		''' <param name="type">Tipo di periferica</param>
+		''' <param name="address">Indirizzo periferica</param>
+		''' <remarks></remarks>
+		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+			MyBase.New(type, address, Asc("I"))
+		End Sub
+	End Class
+End Namespace
