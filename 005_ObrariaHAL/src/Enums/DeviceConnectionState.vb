@@ -23,5 +23,17 @@ Namespace Enums
     ''' Stato di connessione persa
     ''' </summary>
     Lost
+    ''' <summary>
+    ''' Connessione interrotta dal dispositivo remoto
+    ''' </summary>
+    Disconnected
+    ''' <summary>
+    ''' Modem senza segnale di rete
+    ''' </summary>
+    NoMobilePhoneSignal
+    ''' <summary>
+    ''' Connessione persa, in attesa di riaprirla
+    ''' </summary>
+    Reconnecting
   End Enum
 End Namespace
