@@ -8,3 +8,5 @@ mysql -e "CREATE DATABASE IF NOT EXISTS obraria;
   CREATE USER IF NOT EXISTS 'obraria'@'127.0.0.1' IDENTIFIED BY 'obraria';
   GRANT ALL ON obraria.* TO 'obraria'@'localhost';
   GRANT ALL ON obraria.* TO 'obraria'@'127.0.0.1';"
+# The program's tables.
+mysql obraria < "$(dirname "$0")/../001_Test/src/Database.sql"
