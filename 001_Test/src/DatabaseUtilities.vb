@@ -39,7 +39,7 @@ Public Class DatabaseUtilities
     Public Sub New()
         Dim cfg As AppSettings = LORVITOR.Serialization.Xml(Of AppSettings).ReadXml("app.config")
         _dst = New DatabaseSchema
-        _db = New LORVITOR.Data.Database(cfg.ConnectionString, LORVITOR.Data.Database.ManagedCollectionTypes.None)
+        _db = New LORVITOR.Data.Database(cfg.ConnectionString, LORVITOR.Data.Database.ManagedCollectionTypes.MySQL_5)
         ' The lazy +? makes each match a single two-digit pair, so every match is one byte.
         _hexString = New Regex("([\dA-Fa-f]{2})+?")
     End Sub
@@ -214,7 +214,7 @@ Public Class DatabaseUtilities
     Public Function MDAGetAlarms(ByVal deviceID As Integer) As MDA.Alarm()
         Dim alarms As New List(Of MDA.Alarm)
         Try
-            _db.LoadTable(_dst.Alarms, String.Format("{0} = {1}", _dst.Alarms.DeviceIDColumn.ColumnName, deviceID))
+            _db.LoadTable(_dst.Alarms, String.Format("{0} = {1}", _dst.Alarms.DeviceIDColumn.ColumnName, deviceID), True)
             For Each row As DatabaseSchema.AlarmsRow In _dst.Alarms
                 Dim alarm As New MDA.Alarm
                 alarm.AlarmTime = row.DayTime

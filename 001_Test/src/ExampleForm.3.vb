@@ -286,7 +286,7 @@ Partial Public Class ExampleForm
         ' selection created.
         SetDevice(_settings.DeviceType)
 
-        LORVITOR.UI.Utils.ComboboxBindEnumeration(cmbMDATexts, GetType(MDA.Enums.TextIndex), False)
+        LORVITOR.Utils.ComboboxBindEnumeration(cmbMDATexts, GetType(MDA.Enums.TextIndex), False)
         ' The strings file is optional. If present, its lines fill a drop-down list. If absent, a
         ' simple box takes free text.
         If File.Exists("mdastrings.txt") Then
@@ -367,7 +367,7 @@ Partial Public Class ExampleForm
         EndCommand(info)
     End Sub
 
-    Private Sub btnViewRecords_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMDAViewRecords.Click, btnZKTAViewRecords.Click
+    Private Sub btnViewRecords_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMDAViewRecords.Click, btnZKTAViewRecords.Click, btnC3ViewRecords.Click
         Dim rf As New RecordViewerForm
         rf.DataSource = _records
         rf.ShowDialog(Me)

@@ -396,7 +396,7 @@ Partial Public Class ExampleForm
 
         Try
             Dim du As New DatabaseUtilities
-            Dim kl As New KeyList
+            Dim kl As New MDA.KeyList
 
             ' There is no empty check here, so an empty table still sends an empty KeyList. Every
             ' element must be an MDA.Key or the For Each conversion throws, and only KeyCode is

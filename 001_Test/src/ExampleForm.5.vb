@@ -338,7 +338,7 @@ Partial Public Class ExampleForm
             EndCommand(result)
             Exit Sub
         End If
-        If Not TypeOf _records(0) Is MDA.Record Then
+        If Not TypeOf _records(0) Is STK50.Record Then
             result = "Nulla da salvare"
             EndCommand(result)
             Exit Sub
