@@ -14,7 +14,7 @@ Imports Obraria.HAL.Utils
 ''' Exception with the message added, other errors are rethrown, and a missing response gives a
 ''' default value.
 ''' </summary>
-<DeviceFamilyAttribute("C3", RequestType.ByteProtocol), _
+<DeviceFamilyAttribute("C3", FamilyCode), _
 Description("Bollatrice C3"), _
 System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual), _
 System.Runtime.InteropServices.ProgId("C3.C3Base")> _
@@ -113,9 +113,9 @@ Public MustInherit Class C3Base
 
     <DeviceCommand()> _
     Public Function GetCount() As Integer
-        ' The door comes from Config.Property("DoorId"). Requests that use it fail the same
+        ' The door comes from Config.Item("DoorId"). Requests that use it fail the same
         ' way as the others if the key is missing.
-        Dim req As New GetCountRequest(Me.Address, Me.Config.Property("DoorId"))
+        Dim req As New GetCountRequest(Me.Address, Me.Config.Item("DoorId"))
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is IntResponse Then
@@ -133,7 +133,7 @@ Public MustInherit Class C3Base
 
     <DeviceCommand()> _
     Public Function ClearPointers() As Boolean
-        Dim req As New ClearDataRequest(Me.Address, Me.Config.Property("DoorId"))
+        Dim req As New ClearDataRequest(Me.Address, Me.Config.Item("DoorId"))
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is BoolResponse Then
@@ -184,7 +184,7 @@ Public MustInherit Class C3Base
     <DeviceCommand()> _
     Public Function GetRecords() As Record()
 
-        Dim req As New GetRecordsRequest(Me.Address, Me.Config.Property("DoorId"))
+        Dim req As New GetRecordsRequest(Me.Address, Me.Config.Item("DoorId"))
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is GetRecordsResponse Then
@@ -221,7 +221,7 @@ Public MustInherit Class C3Base
 
     <DeviceCommand()> _
     Public Function GetSecuritySettings() As SecuritySettingsSchema
-        Dim req As New GetSecuritySettingsRequest(Me.Address, Me.Config.Property("DoorId"))
+        Dim req As New GetSecuritySettingsRequest(Me.Address, Me.Config.Item("DoorId"))
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is GetSecuritySettingsResponse Then
@@ -240,7 +240,7 @@ Public MustInherit Class C3Base
 
     <DeviceCommand()> _
     Public Function SetSecuritySettings(ByVal dst As SecuritySettingsSchema) As Boolean
-        Dim req As New SetSecuritySettingsRequest(Me.Address, Me.Config.Property("DoorId"), dst)
+        Dim req As New SetSecuritySettingsRequest(Me.Address, Me.Config.Item("DoorId"), dst)
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is BoolResponse Then
@@ -281,7 +281,7 @@ Public MustInherit Class C3Base
     End Function
 
     Public Function SetDoorDriverTime(ByVal time As Integer) As Boolean
-        Dim req As New SetDoorDriveTimeRequest(Me.Address, time, Me.Config.Property("DoorId"))
+        Dim req As New SetDoorDriveTimeRequest(Me.Address, Me.Config.Item("DoorId"), time)
         Dim resp As Response = Me.SendRequest(req)
         If resp IsNot Nothing Then
             If TypeOf resp Is BoolResponse Then
@@ -559,6 +559,16 @@ Friend Class C3Utils
         Else
             Return ((CInt(from.Hours) * 100 + from.Minutes) << 16) + ([to].Hour * 100 + [to].Minute)
         End If
+    End Function
+
+    ''' <summary>
+    ''' Inverse of Time2Int: index 0 is the HHMM time in the upper 16 bits, index 1 the one in the
+    ''' lower 16. Example: 54396625 gives 08:30 and 17:45; 0 gives two zero times.
+    ''' </summary>
+    Public Shared Function Int2Time(ByVal value As Integer) As TimeSpan()
+        Dim from As Integer = value >> 16
+        Dim [to] As Integer = value And &HFFFF
+        Return New TimeSpan() {New TimeSpan(from \ 100, from Mod 100, 0), New TimeSpan([to] \ 100, [to] Mod 100, 0)}
     End Function
 
     ''' <summary>

@@ -13,6 +13,36 @@ Public Class C3Response
 End Class
 
 
+''' <summary>
+''' A failure reported by the device or by the driver's own checks (code 0), with its text.
+''' </summary>
+Public Class DeviceExceptionResponse
+    Inherits C3Response
+
+    Private ReadOnly _code As Integer
+    Private ReadOnly _message As String
+
+    Public ReadOnly Property Code() As Integer
+        Get
+            Return _code
+        End Get
+    End Property
+
+    Public ReadOnly Property Message() As String
+        Get
+            Return _message
+        End Get
+    End Property
+
+    Public Sub New(ByVal address As Integer, ByVal code As Integer, ByVal message As String)
+        MyBase.New(address)
+        _code = code
+        _message = message
+    End Sub
+
+End Class
+
+
 Public Class IntResponse
     Inherits C3Response
 

@@ -166,7 +166,7 @@ Public Module Enums
 
         name = [Enum].GetName(GetType(Parameters), p)
         info = GetType(Parameters).GetField(name, BindingFlags.Public Or BindingFlags.Static)
-        attributes = info.GetCustomAttributes(GetType(ReadOnlyAttribute), False)
+        attributes = info.GetCustomAttributes(GetType(ReadOnlyParamAttribute), False)
         ' A nonzero count converts to True.
         If attributes.Length Then
             Return True
