@@ -61,7 +61,7 @@ Public Class C3Tests
         Assert.Equal(3, records(0).DeviceId)
         Dim table = dev.GetRecordsTable()
         Assert.Equal(4, table.Rows.Count)
-        Assert.Equal(New Date(2024, 3, 4, 17, 45, 59), table.Rows(3)("RecordDate"))
+        Assert.Equal(New Date(2024, 3, 4, 17, 45, 59), CDate(table.Rows(3)("RecordDate")))
         Assert.Null(table.GetChanges())
     End Sub
 
