@@ -416,16 +416,15 @@ int SetDeviceData(void *h, const char *tablename, const char *data, const char *
     int rc = enter(h, tablename, &p, &t);
     (void)options;
     if (rc) return leave(rc);
+    char keys[256], name[40];
+    snprintf(keys, sizeof keys, ",%s,", t->key);
     copy = strdup(data ? data : "");
     for (line = strtok_r(copy, "\r\n", &save); line && !rc; line = strtok_r(NULL, "\r\n", &save)) {
         cond_t v, key = {0};
         if ((rc = parse_pairs(t, line, "\t", 0, &v))) break;
         for (int i = 0; i < v.n; i++) {
-            char name[40];
             snprintf(name, sizeof name, ",%s,", t->col[v.col[i]]);
-            char keys[256];
-            snprintf(keys, sizeof keys, ",%s,", t->key);
-            if (t->key[0] && strstr(keys, name)) {
+            if (strstr(keys, name)) {
                 key.col[key.n] = v.col[i];
                 strcpy(key.val[key.n++], v.val[i]);
             }
