@@ -17,7 +17,7 @@ Namespace Plugin
 
 #Region "Constants"
 
-        Private Shared IPLUGIN_TYPE As Type = GetType(IPlugin)
+        Private Shared IPLUGIN_TYPE As System.Type = GetType(IPlugin)
 
 #End Region
 
@@ -77,7 +77,7 @@ Namespace Plugin
         End Function
 
         ' interfaceType - the type of the interface to the plugin you want to load
-        Public Function GetPlugins(ByVal interfaceType As Type) As PluginInfo()
+        Public Function GetPlugins(ByVal interfaceType As System.Type) As PluginInfo()
             Return PluginManager.GetPlugins(Me.PluginsPath, interfaceType, String.Empty)
         End Function
 
@@ -90,7 +90,7 @@ Namespace Plugin
             Return PluginManager.GetPlugins(New String() {pathOrFileName}, System.Type.GetType(interfaceName), String.Empty)
         End Function
 
-        Public Shared Function GetPlugins(ByVal pathOrFileName As String, ByVal interfaceType As Type) As PluginInfo()
+        Public Shared Function GetPlugins(ByVal pathOrFileName As String, ByVal interfaceType As System.Type) As PluginInfo()
             Return PluginManager.GetPlugins(New String() {pathOrFileName}, interfaceType, String.Empty)
         End Function
 
@@ -99,11 +99,11 @@ Namespace Plugin
             Return PluginManager.GetPlugins(New String() {pathOrFileName}, IPLUGIN_TYPE, guid.ToString)
         End Function
 
-        Public Shared Function GetPlugins(ByVal pathOrFileName As String, ByVal interfaceType As Type, ByVal guid As Guid) As PluginInfo()
+        Public Shared Function GetPlugins(ByVal pathOrFileName As String, ByVal interfaceType As System.Type, ByVal guid As Guid) As PluginInfo()
             Return PluginManager.GetPlugins(New String() {pathOrFileName}, interfaceType, guid.ToString)
         End Function
 
-        Public Shared Function GetPlugins(ByVal paths As String(), ByVal interfaceType As Type, ByVal guid As String) As PluginInfo()
+        Public Shared Function GetPlugins(ByVal paths As String(), ByVal interfaceType As System.Type, ByVal guid As String) As PluginInfo()
 
             Dim plugins_info As New List(Of PluginInfo)()
             Dim path As String, path_info As String
@@ -139,12 +139,12 @@ Namespace Plugin
 
         End Function
 
-        Private Shared Function GetInterface(ByVal objType As Type, ByVal interfaceName As String) As Type
+        Private Shared Function GetInterface(ByVal objType As System.Type, ByVal interfaceName As String) As System.Type
             Return objType.GetInterface(interfaceName, True)
         End Function
 
-        Private Shared Sub ExamineAssembly(ByVal objDLL As Assembly, ByVal interfaceType As Type, ByVal guid As String, ByVal plugins As List(Of PluginInfo))
-            Dim objType, intFace As Type, guids() As GuidAttribute
+        Private Shared Sub ExamineAssembly(ByVal objDLL As Assembly, ByVal interfaceType As System.Type, ByVal guid As String, ByVal plugins As List(Of PluginInfo))
+            Dim objType, intFace As System.Type, guids() As GuidAttribute
 
             ' If GetTypes or a later step throws, the rest of this assembly is skipped. Plugins
             ' already added from it stay in the list.

@@ -32,7 +32,7 @@ Namespace Collections.Generic
             Set(ByVal value As T)
                 Dim found As T = FindByName(name)
                 If Not (found Is Nothing) Then
-                    found = value
+                    Me(IndexOf(name)) = value
                 End If
             End Set
         End Property

@@ -22,7 +22,7 @@ Namespace Collections.Generic
 
         Sub ReadXml(ByVal reader As System.Xml.XmlReader) Implements System.Xml.Serialization.IXmlSerializable.ReadXml
 
-            Dim xmlSerial As New XmlSerializer(GetType(Entry()), New Type() {GetType(Entry)})
+            Dim xmlSerial As New XmlSerializer(GetType(Entry()), New System.Type() {GetType(Entry)})
 
             ' This moves past the wrapper start element so the serializer starts at the array
             ' element.
@@ -42,7 +42,7 @@ Namespace Collections.Generic
         End Sub
 
         Sub WriteXml(ByVal writer As System.Xml.XmlWriter) Implements System.Xml.Serialization.IXmlSerializable.WriteXml
-            Dim xmlSerial As New XmlSerializer(GetType(Entry()), New Type() {GetType(Entry)})
+            Dim xmlSerial As New XmlSerializer(GetType(Entry()), New System.Type() {GetType(Entry)})
 
             ' The upper bound is Count - 1, so a Count of 3 gives 3 slots and an empty dictionary
             ' gives a zero-length array.
