@@ -1485,19 +1485,20 @@ Public Class Database
          Dim index2 As Integer = 0
          Do
             Dim updatingTable As DataTable = originalTables(index2)
-            ' The adapter's select command must point at this table before the builder commands
-            ' are rebuilt, because the command builder derives INSERT, UPDATE and DELETE from
-            ' the current select.
-            CreateSelectCommand(updatingTable.TableName, String.Empty, String.Empty)
-            PrepareBuilderCommands(updateSource)
-
             Try
+               ' The adapter's select command must point at this table before the builder commands
+               ' are rebuilt, because the command builder derives INSERT, UPDATE and DELETE from
+               ' the current select.
+               CreateSelectCommand(updatingTable.TableName, String.Empty, String.Empty)
+               PrepareBuilderCommands(updateSource)
+
                _adapter.Update(updatingTable)
             Catch x As SystemException
-               ' The failing row was reported through RowUpdated just before the exception, so
-               ' the message is built from that captured event rather than from the exception.
+               ' A failing row was reported through RowUpdated just before the exception, so
+               ' the message is built from that captured event; without one (e.g. the builder
+               ' failed) it carries the exception's message.
                abortOperation = True
-               Dim errorMessage As String = CreateUpdateErrorMessage()
+               Dim errorMessage As String = CreateUpdateErrorMessage(x)
                updateBuilder = New Exception(errorMessage)
             End Try
             index2 += 1
@@ -1557,12 +1558,13 @@ Public Class Database
    End Sub
 
    ''' <summary>
-   ''' Builds the message from the last RowUpdated event captured during Update. The key values
-   ''' of the failing row are listed after it.
+   ''' Builds the message from the last RowUpdated event captured during Update, or from x when
+   ''' none was captured. The key values of the failing row are listed after it.
    ''' </summary>
-   Private Function CreateUpdateErrorMessage() As String
+   Private Function CreateUpdateErrorMessage(ByVal x As Exception) As String
       Dim e As System.Data.Common.RowUpdatedEventArgs = _RowUpdatedEventArgs
       Dim errorMessage As String = S("E' impossibile eseguire l'operazione richiesta. {0}" & _connection.Database & vbCrLf & vbCrLf)
+      If e Is Nothing Then Return errorMessage & x.Message
       If e.StatementType = StatementType.Batch Then
          errorMessage = S("Si è verificato un errore durante l'esecuzione del comando 'Batch' ")
       ElseIf e.StatementType = StatementType.Delete Then
