@@ -1495,7 +1495,7 @@ Public Class Database
                _adapter.Update(updatingTable)
             Catch x As SystemException
                ' A failing row was reported through RowUpdated just before the exception, so
-               ' the message is built from that captured event; without one (e.g. the builder
+               ' the message is built from that captured event; without it (e.g. the builder
                ' failed) it carries the exception's message.
                abortOperation = True
                Dim errorMessage As String = CreateUpdateErrorMessage(x)
@@ -1559,12 +1559,12 @@ Public Class Database
 
    ''' <summary>
    ''' Builds the message from the last RowUpdated event captured during Update, or from x when
-   ''' none was captured. The key values of the failing row are listed after it.
+   ''' no failing row was captured. The key values of the failing row are listed after it.
    ''' </summary>
    Private Function CreateUpdateErrorMessage(ByVal x As Exception) As String
       Dim e As System.Data.Common.RowUpdatedEventArgs = _RowUpdatedEventArgs
       Dim errorMessage As String = S("E' impossibile eseguire l'operazione richiesta. {0}" & _connection.Database & vbCrLf & vbCrLf)
-      If e Is Nothing Then Return errorMessage & x.Message
+      If e Is Nothing OrElse e.Errors Is Nothing Then Return errorMessage & x.Message
       If e.StatementType = StatementType.Batch Then
          errorMessage = S("Si è verificato un errore durante l'esecuzione del comando 'Batch' ")
       ElseIf e.StatementType = StatementType.Delete Then

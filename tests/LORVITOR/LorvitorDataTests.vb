@@ -79,15 +79,17 @@ Public Class LorvitorDataTests
         Assert.NotNull(table.GetChanges())
         Assert.Equal(5, _db.ExecuteScalar(Of Integer)("SELECT qty FROM lv_item WHERE id = @{0}", 1).Value)
 
-        ' A table without a primary key fails in the command builder, before any row.
+        ' A table without a primary key fails in the command builder, after lv_item was saved
+        ' in the same transaction: the message is the builder's and the next Commit works.
         _db.ExecuteNonQuery("DROP TABLE IF EXISTS lv_nokey")
         _db.ExecuteNonQuery("CREATE TABLE lv_nokey (n INT)")
         Dim noKey = _db.LoadTable("lv_nokey")
         noKey.Rows.Add(1)
-        ex = Assert.ThrowsAny(Of Exception)(Sub() _db.Commit(noKey))
-        Assert.DoesNotContain("Object reference", ex.Message)
-
         table.Rows.Find(3).RejectChanges()
+        ex = Assert.ThrowsAny(Of Exception)(Sub() _db.Commit(table, noKey))
+        Assert.Contains("key", ex.Message)
+        Assert.Equal(5, _db.ExecuteScalar(Of Integer)("SELECT qty FROM lv_item WHERE id = @{0}", 1).Value)
+
         _db.Commit(table)
         Assert.Equal(0, _db.ExecuteScalar(Of Integer)("SELECT qty FROM lv_item WHERE id = @{0}", 1).Value)
     End Sub
