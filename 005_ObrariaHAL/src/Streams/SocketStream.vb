@@ -27,10 +27,7 @@ Namespace Global.Obraria.Streams
         Public Overrides Sub Open()
             Close()
             _client = New TcpClient()
-            If Not _client.ConnectAsync(HostName, Port).Wait(Math.Max(ReadTimeout, 1000)) Then
-                Close()
-                Throw New TimeoutException(String.Format("Connessione a {0}:{1} non riuscita", HostName, Port))
-            End If
+            _client.Connect(HostName, Port)
             _stream = _client.GetStream()
         End Sub
 
