@@ -419,8 +419,10 @@ Partial Public Class ExampleForm
     End Sub
 
     Private Sub dev_ConnectionStateChanged(ByVal sender As Object, ByVal e As Obraria.HAL.DeviceConnectionStateEventArgs) Handles dev.ConnectionStateChanged
-        ' Only Disconnected is handled here. Other connection states are ignored.
-        If e.State = Obraria.HAL.Enums.DeviceConnectionState.Disconnected Then
+        ' The line dropped: the GSM drivers report it as Reconnecting or NoMobilePhoneSignal.
+        ' Other connection states are ignored.
+        If e.State = Obraria.HAL.Enums.DeviceConnectionState.Disconnected OrElse e.State = Obraria.HAL.Enums.DeviceConnectionState.Reconnecting OrElse
+           e.State = Obraria.HAL.Enums.DeviceConnectionState.NoMobilePhoneSignal Then
             MessageBox.Show(Me, "Comunicazione interrotta dal dispositivo remoto", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
             UpdateUI()
         End If
