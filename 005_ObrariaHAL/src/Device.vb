@@ -183,7 +183,7 @@ Public MustInherit Class Device
 
     ''' <summary>
     ''' Like SendRequest, but it runs entirely on the calling thread. It uses no worker, monitor,
-    ''' DataSent or DataReceived events, and no OnPacketComplete call.
+    ''' DataSent or DataReceived events.
     ''' </summary>
     Public Function SendRequestV2(ByVal req As Request) As Response
         Dim res As Response = Nothing
@@ -222,6 +222,7 @@ Public MustInherit Class Device
                     Else
                         rxPacket.Add(CByte(Me.Stream.ReadByte))
                         lastCharTime = Now
+                        OnPacketComplete(e)
                     End If
                     If (Now - lastCharTime).TotalMilliseconds > Me.Stream.ReadTimeout Then
                         _timedOut = True
@@ -567,7 +568,7 @@ Public MustInherit Class Device
                     If ((Now - LastCharTime).TotalMilliseconds > 50 AndAlso rxBuffer.Count > 0) OrElse
                         rxBuffer.Count > 64 Then
                         'genera l'evento aggiornamento ricezione dati
-                        RaiseEvent DataReceived(sender, New DeviceDataEventArgs(rxBuffer.ToArray))
+                        RaiseEvent DataReceived(Me, New DeviceDataEventArgs(rxBuffer.ToArray))
                         rxBuffer.Clear()
                     End If
                 End If
@@ -578,7 +579,7 @@ Public MustInherit Class Device
         End While
         'genera l'evento aggiornamento ricezione dati
         If _raiseCommunicationEvents AndAlso rxBuffer.Count > 0 Then
-            RaiseEvent DataReceived(sender, New DeviceDataEventArgs(rxBuffer.ToArray))
+            RaiseEvent DataReceived(Me, New DeviceDataEventArgs(rxBuffer.ToArray))
             rxBuffer.Clear()
         End If
         If _timedOut Then

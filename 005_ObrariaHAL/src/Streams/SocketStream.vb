@@ -27,7 +27,15 @@ Namespace Global.Obraria.Streams
         Public Overrides Sub Open()
             Close()
             _client = New TcpClient()
-            If Not _client.ConnectAsync(HostName, Port).Wait(Math.Max(ReadTimeout, 1000)) Then
+            Dim done As Boolean
+            Try
+                done = _client.ConnectAsync(HostName, Port).Wait(Math.Max(ReadTimeout, 1000))
+            Catch ex As AggregateException
+                ' The task wraps the socket's own error (e.g. connection refused).
+                Close()
+                Throw ex.InnerException
+            End Try
+            If Not done Then
                 Close()
                 Throw New TimeoutException(String.Format("Connessione a {0}:{1} non riuscita", HostName, Port))
             End If
