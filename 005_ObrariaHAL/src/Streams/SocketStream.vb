@@ -26,18 +26,24 @@ Namespace Global.Obraria.Streams
 
         Public Overrides Sub Open()
             Close()
-            _client = New TcpClient()
-            Dim done As Boolean
-            Try
-                done = _client.ConnectAsync(HostName, Port).Wait(Math.Max(ReadTimeout, 1000))
-            Catch ex As AggregateException
-                ' The task wraps the socket's own error (e.g. connection refused).
+            Dim client As New TcpClient()
+            _client = client
+            ' The connection is made on a thread of its own (not the pool's, which may be busy)
+            ' so that it can be given up after ReadTimeout.
+            Dim err As Exception = Nothing
+            Dim t As New Threading.Thread(Sub()
+                                              Try
+                                                  client.Connect(HostName, Port)
+                                              Catch ex As Exception
+                                                  err = ex
+                                              End Try
+                                          End Sub)
+            t.IsBackground = True
+            t.Start()
+            If Not t.Join(Math.Max(ReadTimeout, 1000)) Then err = New TimeoutException(String.Format("Connessione a {0}:{1} non riuscita", HostName, Port))
+            If err IsNot Nothing Then
                 Close()
-                Throw ex.InnerException
-            End Try
-            If Not done Then
-                Close()
-                Throw New TimeoutException(String.Format("Connessione a {0}:{1} non riuscita", HostName, Port))
+                Throw err
             End If
             _stream = _client.GetStream()
         End Sub
