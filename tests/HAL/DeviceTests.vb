@@ -148,9 +148,11 @@ Public Class DeviceTests
                                          received.Append(Encoding.ASCII.GetString(e.Buffer))
                                      End Sub
 
-        Assert.Equal("PING", Answer(dev.SendRequest(New ProbeRequest("ping"))))
-        Assert.Equal("ping" & vbLf, sent.ToString)
-        Assert.Equal("PING" & vbLf, received.ToString)
+        ' Over 64 bytes, so DataReceived fires while reading and at the end.
+        Dim ping = "ping" & New String("."c, 70)
+        Assert.Equal(ping.ToUpper, Answer(dev.SendRequest(New ProbeRequest(ping))))
+        Assert.Equal(ping & vbLf, sent.ToString)
+        Assert.Equal(ping.ToUpper & vbLf, received.ToString)
         Assert.All(senders, Sub(s) Assert.Same(dev, s))
 
         Assert.Equal("PONG", Answer(dev.SendRequestV2(New ProbeRequest("pong"))))
