@@ -26,25 +26,8 @@ Namespace Global.Obraria.Streams
 
         Public Overrides Sub Open()
             Close()
-            Dim client As New TcpClient()
-            _client = client
-            ' The connection is made on a thread of its own (not the pool's, which may be busy)
-            ' so that it can be given up after ReadTimeout.
-            Dim err As Exception = Nothing
-            Dim t As New Threading.Thread(Sub()
-                                              Try
-                                                  client.Connect(HostName, Port)
-                                              Catch ex As Exception
-                                                  err = ex
-                                              End Try
-                                          End Sub)
-            t.IsBackground = True
-            t.Start()
-            If Not t.Join(Math.Max(ReadTimeout, 1000)) Then err = New TimeoutException(String.Format("Connessione a {0}:{1} non riuscita", HostName, Port))
-            If err IsNot Nothing Then
-                Close()
-                Throw err
-            End If
+            _client = New TcpClient()
+            _client.Connect(HostName, Port)
             _stream = _client.GetStream()
         End Sub
 
