@@ -211,8 +211,8 @@ Partial Public Class ExampleForm
             ' Although it is named wed, this slot covers Monday to Friday; the days are flags
             ' combined with Or. Each slot string is a "start - end" range, and the weekend slot
             ' lists three of them.
-            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Mon Or ST.STA50.Enums.DayOfWeek.Tue Or ST.STA50.Enums.DayOfWeek.Wed Or ST.STA50.Enums.DayOfWeek.Thu Or ST.STA50.Enums.DayOfWeek.Fri, New String() {"13:00 - 18:59"})
-            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Sat Or ST.STA50.Enums.DayOfWeek.Sun, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
+            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, New String() {"13:00 - 18:59"})
+            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
             If dev.SetProtection(New TimeSlot() {sunsat, wed}) Then
                 msg = "Operazione conclusa con successo"
             Else
@@ -233,8 +233,8 @@ Partial Public Class ExampleForm
 
         Try
 
-            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Mon Or ST.STA50.Enums.DayOfWeek.Tue Or ST.STA50.Enums.DayOfWeek.Wed Or ST.STA50.Enums.DayOfWeek.Thu Or ST.STA50.Enums.DayOfWeek.Fri, New String() {"13:00 - 18:59"})
-            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Sat Or ST.STA50.Enums.DayOfWeek.Sun, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
+            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, New String() {"13:00 - 18:59"})
+            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
             If dev.SetProtection(New TimeSlot() {sunsat, wed}) Then
                 msg = "Operazione conclusa con successo"
             Else

@@ -751,13 +751,13 @@ Namespace STA50
             ' The device numbers days Monday = 1 to Sunday = 7, while DayOfWeek has Sunday = 0, so
             ' every day is mapped explicitly.
             Select Case _time.DayOfWeek
-                Case DayOfWeek.Sunday : Data(3) = Utils.BinaryToBCD(7)
-                Case DayOfWeek.Monday : Data(3) = Utils.BinaryToBCD(1)
-                Case DayOfWeek.Tuesday : Data(3) = Utils.BinaryToBCD(2)
-                Case DayOfWeek.Wednesday : Data(3) = Utils.BinaryToBCD(3)
-                Case DayOfWeek.Thursday : Data(3) = Utils.BinaryToBCD(4)
-                Case DayOfWeek.Friday : Data(3) = Utils.BinaryToBCD(5)
-                Case DayOfWeek.Saturday : Data(3) = Utils.BinaryToBCD(6)
+                Case System.DayOfWeek.Sunday : Data(3) = Utils.BinaryToBCD(7)
+                Case System.DayOfWeek.Monday : Data(3) = Utils.BinaryToBCD(1)
+                Case System.DayOfWeek.Tuesday : Data(3) = Utils.BinaryToBCD(2)
+                Case System.DayOfWeek.Wednesday : Data(3) = Utils.BinaryToBCD(3)
+                Case System.DayOfWeek.Thursday : Data(3) = Utils.BinaryToBCD(4)
+                Case System.DayOfWeek.Friday : Data(3) = Utils.BinaryToBCD(5)
+                Case System.DayOfWeek.Saturday : Data(3) = Utils.BinaryToBCD(6)
             End Select
 
             Data(4) = Utils.BinaryToBCD(CType(_time.Day, Byte))

@@ -10,7 +10,7 @@ Namespace STA50
         Inherits STDevice
 
         Public Sub New()
-            Type = Enums.DeviceType.STA50
+            Type = ST.Enums.DeviceType.STA50
         End Sub
 
 #Region " Overrides "
@@ -22,13 +22,13 @@ Namespace STA50
             Dim idx As Integer = -1
 
             ' Costruisci i buffer
-            Static endOfTransmissionBuffer() As Byte = {Enums.AsciiControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H41, &H32, &H35, &H44, Enums.AsciiControlChars.ETX} ' <STX>"FFFF1B46A25D<ETX>"
-            Static invertedEnptyTransactionLog() As Byte = {Enums.AsciiControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H35, &H44, &H41, &H32, Enums.AsciiControlChars.ETX} ' <STX>"FFFF1B465DA2<ETX>"
+            Static endOfTransmissionBuffer() As Byte = {ST.Enums.ControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H41, &H32, &H35, &H44, ST.Enums.ControlChars.EOT} ' <STX>"FFFF1B46A25D<ETX>"
+            Static invertedEnptyTransactionLog() As Byte = {ST.Enums.ControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H35, &H44, &H41, &H32, ST.Enums.ControlChars.EOT} ' <STX>"FFFF1B465DA2<ETX>"
             Static len As Integer = endOfTransmissionBuffer.Length
 
             ' Cerca il buffer se c'è il terminatore
             Do
-                idx = Array.IndexOf(Of Byte)(buffer, Enums.AsciiControlChars.STX, idx + 1)
+                idx = Array.IndexOf(Of Byte)(buffer, ST.Enums.ControlChars.STX, idx + 1)
 
                 If idx < 0 OrElse buffer.Length < idx + len Then
                     Return False ' idx < 0 se non è presente l'inizio pacchetto
@@ -54,7 +54,7 @@ Namespace STA50
                 found = ContainsEndOfGetRecordsPacket(e.ReceiveBuffer.ToArray)
 
             Else
-                found = e.ReceiveBuffer.LastIndexOf(Enums.AsciiControlChars.ETX) > 0
+                found = e.ReceiveBuffer.LastIndexOf(ST.Enums.ControlChars.EOT) > 0
 
             End If
             If found Then
@@ -77,7 +77,7 @@ Namespace STA50
                 found = ContainsEndOfGetRecordsPacket(e.ReceiveBuffer.ToArray)
 
             Else
-                found = e.ReceiveBuffer.LastIndexOf(Enums.AsciiControlChars.ETX) > 0
+                found = e.ReceiveBuffer.LastIndexOf(ST.Enums.ControlChars.EOT) > 0
             End If
 
             If found Then

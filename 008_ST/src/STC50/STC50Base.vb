@@ -147,7 +147,7 @@ Namespace STC50
                     If i > texts.Length - 1 Then
                         req = New SendCauseRequest(Type, Address - 1)
                     Else
-                        req = New SendCauseRequest(Type, Address - 1, texts(i).Code, texts(i).Value)
+                        req = New SendCauseRequest(Type, Address - 1, texts(i).Code, texts(i).at)
                     End If
                     resp = SendRequest(req)
                     If Not resp Is Nothing Then
@@ -342,15 +342,15 @@ Namespace STC50
         ''' does not apply. Both frames are the same length, so startTabInfoSize serves both.
         ''' </summary>
         Private Function ContainsEndOfGetRecordsPacket(ByVal buffer() As Byte) As Boolean
-            Static startTabInfoDef As Byte() = New Byte() {STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H41, &H32, &H35, &H44, ETX}
-            Static startTabDateDef As Byte() = New Byte() {STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H35, &H44, &H41, &H32, ETX}
+            Static startTabInfoDef As Byte() = New Byte() {ST.Enums.ControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H41, &H32, &H35, &H44, ST.Enums.ControlChars.EOT}
+            Static startTabDateDef As Byte() = New Byte() {ST.Enums.ControlChars.STX, &H46, &H46, &H46, &H46, &H31, &H42, &H34, &H36, &H35, &H44, &H41, &H32, ST.Enums.ControlChars.EOT}
             Static startTabInfoSize As Integer = startTabInfoDef.Length
 
             Dim index As Integer = -1
             Do While True
                 ' Each pass searches from just after the previous STX, so every STX is tried as a
                 ' frame start.
-                index = Array.IndexOf(buffer, STX, index + 1)
+                index = Array.IndexOf(buffer, ST.Enums.ControlChars.STX, index + 1)
                 ' Stops when no STX remains, or when too few bytes follow it to hold a whole
                 ' frame.
                 If index < 0 OrElse buffer.Length < index + startTabInfoSize Then Return False
@@ -370,7 +370,7 @@ Namespace STC50
                     e.Response.SetProperties(e.ReceiveBuffer.ToArray)
                 End If
             Else
-                Dim i As Integer = e.ReceiveBuffer.LastIndexOf(ETX)
+                Dim i As Integer = e.ReceiveBuffer.LastIndexOf(ST.Enums.ControlChars.EOT)
                 ' Only an ETX at index 1 or later counts; a buffer whose last ETX is at index 0 is
                 ' not parsed.
                 If i > 0 Then
@@ -393,7 +393,7 @@ Namespace STC50
                     e.IsComplete = True
                 End If
             Else
-                Dim i As Integer = e.ReceiveBuffer.LastIndexOf(ETX)
+                Dim i As Integer = e.ReceiveBuffer.LastIndexOf(ST.Enums.ControlChars.EOT)
                 If i > 0 Then
                     e.IsComplete = True
                 End If

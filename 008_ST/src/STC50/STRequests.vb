@@ -14,7 +14,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("B")))
         End Sub
     End Class
@@ -28,7 +28,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("B")))
         End Sub
     End Class
@@ -53,16 +53,16 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal key As Key)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal key As Key)
             MyBase.New(type, address, CByte(Asc("L")))
             _key = key
         End Sub
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String)
             Me.New(type, address, keyCode, 0)
         End Sub
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String, ByVal timeSlotID As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String, ByVal timeSlotID As Integer)
             MyBase.New(type, address, CByte(Asc("L")))
             _key = New Key(keyCode, timeSlotID)
         End Sub
@@ -127,7 +127,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("I")))
         End Sub
     End Class
@@ -141,7 +141,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("N")))
         End Sub
     End Class
@@ -176,7 +176,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, &HFF)
             _text = "00FFFFFFFFFFFFFF"
             _textIndex = -1
@@ -186,7 +186,7 @@ Namespace STC50
         ''' code is used both as the command byte passed to the base and as the index written into
         ''' the frame.
         ''' </summary>
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal code As Integer, ByVal text As String)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal code As Integer, ByVal text As String)
             MyBase.New(type, address, code)
             _text = text
             _textIndex = code
@@ -266,7 +266,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("G")))
         End Sub
     End Class
@@ -280,7 +280,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("F")))
         End Sub
     End Class
@@ -302,13 +302,13 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("O")))
             ' The time is captured when the request is constructed, not when it is sent.
             _time = Now
         End Sub
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal time As Date)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal time As Date)
             MyBase.New(type, address, CByte(Asc("O")))
             _time = time
         End Sub
@@ -366,7 +366,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("V")))
         End Sub
     End Class
@@ -380,7 +380,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("E")))
         End Sub
     End Class
@@ -400,12 +400,12 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("Y")))
         End Sub
 
         ''' <param name="duration">Duration in tenth of second</param>
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal duration As Byte)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal duration As Byte)
             MyBase.New(type, address, CByte(Asc("Y")))
             _duration = duration
         End Sub
@@ -437,13 +437,13 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal alarmTime As Date)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal alarmTime As Date)
             ' Unlike the other requests, no command byte is passed to the base here.
             MyBase.New(type, address)
             _alarmTime = alarmTime
         End Sub
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address)
             ' Date.MaxValue marks "no alarm time" and is sent as FF FF by GetBytes.
             _alarmTime = Date.MaxValue
@@ -478,7 +478,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("C")))
         End Sub
     End Class
@@ -492,7 +492,7 @@ Namespace STC50
             End Get
         End Property
 
-        Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+        Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, CByte(Asc("R")))
         End Sub
     End Class

@@ -105,7 +105,7 @@ Namespace STC50
                                     End If
                                 Next
 
-                                Dim packetRes As New ResponsePacket(Enums.DeviceType.STK50, 0I, 0I)
+                                Dim packetRes As New ResponsePacket(ST.Enums.DeviceType.STK50, 0I, 0I)
 
                                 packetRes.RawData = validRecords.ToArray
 

@@ -25,7 +25,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Command letter R, sent without data. The reply is parsed by ACKResponse, so any
 			' reply other than its two fixed forms counts as failure.
 			MyBase.New(type, address, Asc("R"))

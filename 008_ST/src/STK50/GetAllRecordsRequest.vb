@@ -42,7 +42,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		Public Sub New( _
-		  ByVal type As Enums.DeviceType, _
+		  ByVal type As ST.Enums.DeviceType, _
 		  ByVal address As Integer)
 			' Uses the same command letter B as GetRecordsRequest. The two differ only in the
 			' response class that parses the reply.
@@ -57,7 +57,7 @@ Namespace STK50
 		''' <param name="ignoreChecksum">Ignora CRC del pacchetto</param>
 		''' <remarks></remarks>
 		Public Sub New( _
-		  ByVal type As Enums.DeviceType, _
+		  ByVal type As ST.Enums.DeviceType, _
 		  ByVal address As Integer, _
 		  ByVal ignoreChecksum As Boolean)
 			MyBase.New(type, address, Asc("B"))

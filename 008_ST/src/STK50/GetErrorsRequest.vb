@@ -24,7 +24,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Command letter E without data. GetErrorsResponse expects a single data byte and
 			' falls back to UNKNOWN otherwise.
 			MyBase.New(type, address, Asc("E"))

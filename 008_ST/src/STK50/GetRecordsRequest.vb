@@ -46,7 +46,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
 		Public Sub New( _
-		  ByVal type As Enums.DeviceType, _
+		  ByVal type As ST.Enums.DeviceType, _
 		  ByVal address As Integer)
 			' Same command letter B as GetAllRecordsRequest. Only the response class differs, and
 			' GetRecordsResponse rejects the whole reply on a bad record checksum.
@@ -61,7 +61,7 @@ Namespace STK50
 		''' <param name="ignoreChecksum">Ignora CRC del pacchetto</param>
 		''' <remarks></remarks>
 		Public Sub New( _
-		  ByVal type As Enums.DeviceType, _
+		  ByVal type As ST.Enums.DeviceType, _
 		  ByVal address As Integer, _
 		  ByVal ignoreChecksum As Boolean)
 			MyBase.New(type, address, Asc("B"))

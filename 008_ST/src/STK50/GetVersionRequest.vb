@@ -26,7 +26,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Command letter V without data. The reply data is returned as ASCII text, and an
 			' empty string means no data came back.
 			MyBase.New(type, address, Asc("V"))

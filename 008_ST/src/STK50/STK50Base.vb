@@ -195,7 +195,7 @@ Namespace STK50
 			Try
 				Me.Connect()
 
-				Dim request As Request = New SendCausesStartRequest(Enums.DeviceType.STK50, Me.Address - 1)
+				Dim request As Request = New SendCausesStartRequest(ST.Enums.DeviceType.STK50, Me.Address - 1)
 				Dim response As Response = Me.SendRequest(request)
 
 				If Not response Is Nothing Then

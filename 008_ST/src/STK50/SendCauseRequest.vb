@@ -38,7 +38,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Empty line: command byte &HFF and a fixed text instead of a caller text.
 			MyBase.New(type, address, &HFF)
 			_text = "00FFFFFFFFFFFFFF"
@@ -53,7 +53,7 @@ Namespace STK50
 		''' <param name="code">Codice causale</param>
 		''' <param name="text">Descrizione causale</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal code As Integer, ByVal text As String)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal code As Integer, ByVal text As String)
 			' The code becomes both the base command byte and TextIndex. GetBytes builds the frame
 			' itself and never calls MyBase.GetBytes.
 			MyBase.New(type, address, code)

@@ -23,7 +23,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Command letter G without data. The reply is acknowledged through ACKResponse's two
 			' fixed reply forms.
 			MyBase.New(type, address, Asc("G"))

@@ -25,7 +25,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Command letter F without data. Success is reported only when the reply matches one
 			' of ACKResponse's two fixed forms.
 			MyBase.New(type, address, Asc("F"))

@@ -45,7 +45,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <param name="alarmTime">Nuovo orario</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal alarmTime As DateTime)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal alarmTime As DateTime)
 			MyBase.New(type, address)
 			_alarmTime = alarmTime
 		End Sub
@@ -57,7 +57,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			MyBase.New(type, address)
 			' DateTime.MaxValue marks a disabled alarm. Passing it to the other constructor has
 			' the same effect.

@@ -32,7 +32,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			' Without a duration, the field default of 1 is sent.
 			MyBase.New(type, address, Asc("Y"))
 		End Sub
@@ -44,7 +44,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <param name="duration">Durata allarme</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal duration As Byte)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal duration As Byte)
 			MyBase.New(type, address, Asc("Y"))
 			_duration = duration
 		End Sub

@@ -46,7 +46,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <param name="key">Codice chiave</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal key As Key)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal key As Key)
 			MyBase.New(type, address, Asc("L"))
 
 			_key = key
@@ -59,7 +59,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <param name="keyCode">Codice chiave</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String)
 			' Time slot 0 is used when none is given.
 			Me.New(type, address, keyCode, 0)
 		End Sub
@@ -72,7 +72,7 @@ Namespace STK50
 		''' <param name="keyCode">Codice chiave</param>
 		''' <param name="timeSlotID">Indice della fascia oraria</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String, ByVal timeSlotID As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal keyCode As String, ByVal timeSlotID As Integer)
 			MyBase.New(type, address, Asc("L"))
 			_key = New Key(keyCode, timeSlotID)
 		End Sub

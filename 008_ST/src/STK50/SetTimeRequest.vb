@@ -44,7 +44,7 @@ Namespace STK50
 		''' <param name="type">Tipo di periferica</param>
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
 			MyBase.New(type, address, Asc("O"))
 			' Now is taken when the request is built, not when it is sent, so any delay before
 			' sending leaves the terminal clock behind.
@@ -58,7 +58,7 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <param name="time">Data e ora da impostare</param>
 		''' <remarks></remarks>
-		Public Sub New(ByVal type As Enums.DeviceType, ByVal address As Integer, ByVal time As DateTime)
+		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer, ByVal time As DateTime)
 			MyBase.New(type, address, Asc("O"))
 			_time = time
 		End Sub
