@@ -120,17 +120,18 @@ Partial Public Class ExampleForm
 
         BeginCommand()
         Try
-            ' Date arguments are year, month, day. Every entry uses year 1, so only day and month
-            ' differ; for example, New Date(1, 12, 25) is 25 December.
-            If dev.SetFestivities(New Date() {New Date(1, 1, 1), _
-                                              New Date(1, 1, 6), _
-                                              New Date(1, 4, 25), _
-                                              New Date(1, 5, 1), _
-                                              New Date(1, 6, 2), _
-                                              New Date(1, 8, 15), _
-                                              New Date(1, 11, 1), _
-                                              New Date(1, 12, 25), _
-                                              New Date(1, 12, 26)}) Then
+            ' Date arguments are year, month, day. The year is not sent, and the driver takes a year
+            ' before 1979 for an empty slot, so every entry uses year 2000; for example,
+            ' New Date(2000, 12, 25) is 25 December.
+            If dev.SetFestivities(New Date() {New Date(2000, 1, 1), _
+                                              New Date(2000, 1, 6), _
+                                              New Date(2000, 4, 25), _
+                                              New Date(2000, 5, 1), _
+                                              New Date(2000, 6, 2), _
+                                              New Date(2000, 8, 15), _
+                                              New Date(2000, 11, 1), _
+                                              New Date(2000, 12, 25), _
+                                              New Date(2000, 12, 26)}) Then
                 msg = "Calendario festività impostato consuccesso"
             Else
                 msg = "Errore impostando il calendario delle festività"

@@ -535,7 +535,7 @@ Namespace STA50
                 End If
 
                 If IsOldDevice Then
-                    Request = New SetProtectionTimeSlotRequest(Type, Address - 1, 1, new_timeslots(0), True)
+                    Request = New SetLevelTimeSlotRequest(Type, Address - 1, 1, new_timeslots(0), True)
                     Response = SendRequest(Request)
                     If Response IsNot Nothing Then
                         If TypeOf Response Is ACKResponse Then

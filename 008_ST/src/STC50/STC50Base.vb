@@ -128,9 +128,7 @@ Namespace STC50
             Dim wasConnected As Boolean = Me.Connected
             Try
                 Connect()
-                ' The start request carries the STK50 device type; the per-slot requests below
-                ' carry Type.
-                Dim req As Request = New SendCausesStartRequest(ST.Enums.DeviceType.STK50, Address - 1)
+                Dim req As Request = New SendCausesStartRequest(Type, Address - 1)
                 Dim resp As Response = SendRequest(req)
                 If Not resp Is Nothing Then
                     If TypeOf resp Is ACKResponse AndAlso Not DirectCast(resp, ACKResponse).Success Then

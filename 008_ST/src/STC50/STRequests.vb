@@ -179,7 +179,7 @@ Namespace STC50
         Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
             MyBase.New(type, address, &HFF)
             _text = "00FFFFFFFFFFFFFF"
-            _textIndex = -1
+            _textIndex = &HFF
         End Sub
 
         ''' <summary>

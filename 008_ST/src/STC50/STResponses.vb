@@ -252,7 +252,10 @@ Namespace STC50
         End Function
 
         Public Overrides Sub SetProperties(ByVal args() As Byte)
-            _records = New List(Of Record)
+            ' Same frames as GetAllRecordsResponse: its parser fills the records.
+            Dim all As New GetAllRecordsResponse(Address)
+            all.SetProperties(args)
+            _records = New List(Of Record)(all.Records)
         End Sub
 
         Public Sub New(ByVal address As Integer)

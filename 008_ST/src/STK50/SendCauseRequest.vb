@@ -39,10 +39,10 @@ Namespace STK50
 		''' <param name="address">Indirizzo periferica</param>
 		''' <remarks></remarks>
 		Public Sub New(ByVal type As ST.Enums.DeviceType, ByVal address As Integer)
-			' Empty line: command byte &HFF and a fixed text instead of a caller text.
+			' Empty line: command byte and index &HFF and a fixed text instead of a caller text.
 			MyBase.New(type, address, &HFF)
 			_text = "00FFFFFFFFFFFFFF"
-			_textIndex = -1
+			_textIndex = &HFF
 		End Sub
 
 		''' <summary>
