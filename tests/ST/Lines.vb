@@ -14,10 +14,16 @@ Friend Module Lines
         End Get
     End Property
 
-    Public Function Ethernet(Of T As {Device, New})(ByVal address As Integer) As T
+    Public ReadOnly Property EthernetPort As Integer
+        Get
+            Return _port.Value
+        End Get
+    End Property
+
+    Public Function Ethernet(Of T As {Device, New})(ByVal address As Integer, Optional ByVal port As Integer = 0) As T
         Dim dev As New T
         dev.Address = address
-        dev.Config = New STxEthernetConfig("127.0.0.1", _port.Value)
+        dev.Config = New STxEthernetConfig("127.0.0.1", If(port = 0, _port.Value, port))
         Return dev
     End Function
 
@@ -31,3 +37,40 @@ Friend Module Lines
     End Function
 
 End Module
+
+''' <summary>A TCP line to the stand-in that damages one hex digit (the first after type and
+''' address) of every frame going one way: the driver's requests or the terminal's replies.</summary>
+Friend NotInheritable Class NoisyLine
+
+    Public ReadOnly Port As Integer
+
+    Public Sub New(ByVal damageReplies As Boolean)
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Dim pump = Sub(a As IO.Stream, b As IO.Stream, damage As Boolean)
+                       Dim pos = 0
+                       Try
+                           Do
+                               Dim c = a.ReadByte()
+                               If c < 0 Then Exit Do
+                               pos = If(c = 2, 0, pos + 1)
+                               If damage AndAlso pos = 5 Then c = If(c = AscW("0"c), AscW("1"c), AscW("0"c))
+                               b.WriteByte(CByte(c))
+                           Loop
+                       Catch ex As IO.IOException
+                       End Try
+                   End Sub
+        Dim t As New Threading.Thread(
+            Sub()
+                Dim near = listener.AcceptTcpClient().GetStream()
+                Dim far = New Net.Sockets.TcpClient("127.0.0.1", Lines.EthernetPort).GetStream()
+                listener.Stop()
+                Threading.Tasks.Task.Run(Sub() pump(far, near, damageReplies))
+                pump(near, far, Not damageReplies)
+            End Sub)
+        t.IsBackground = True
+        t.Start()
+    End Sub
+
+End Class
