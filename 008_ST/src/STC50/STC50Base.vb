@@ -348,7 +348,7 @@ Namespace STC50
             Do While True
                 ' Each pass searches from just after the previous STX, so every STX is tried as a
                 ' frame start.
-                index = Array.IndexOf(buffer, ST.Enums.ControlChars.STX, index + 1)
+                index = Array.IndexOf(buffer, CByte(ST.Enums.ControlChars.STX), index + 1)
                 ' Stops when no STX remains, or when too few bytes follow it to hold a whole
                 ' frame.
                 If index < 0 OrElse buffer.Length < index + startTabInfoSize Then Return False
