@@ -20,10 +20,11 @@ Friend Module Lines
         End Get
     End Property
 
+    ''' <summary>Read timeout 3 s (the connect waits as long): parallel tests slow the first connects.</summary>
     Public Function Ethernet(Of T As {Device, New})(ByVal address As Integer, Optional ByVal port As Integer = 0) As T
         Dim dev As New T
         dev.Address = address
-        dev.Config = New STxEthernetConfig("127.0.0.1", If(port = 0, _port.Value, port))
+        dev.Config = New STxEthernetConfig("127.0.0.1", If(port = 0, _port.Value, port), 3000)
         Return dev
     End Function
 
@@ -32,7 +33,7 @@ Friend Module Lines
         Terminal.Program.Attach(Terminals, pair.Far)
         Dim dev As New T
         dev.Address = address
-        dev.Config = New STx485Config(pair.Near, 9600)
+        dev.Config = New STx485Config(pair.Near, 9600, readTimeOut:=3000)
         Return dev
     End Function
 
@@ -66,7 +67,9 @@ Friend NotInheritable Class NoisyLine
                 Dim near = listener.AcceptTcpClient().GetStream()
                 Dim far = New Net.Sockets.TcpClient("127.0.0.1", Lines.EthernetPort).GetStream()
                 listener.Stop()
-                Threading.Tasks.Task.Run(Sub() pump(far, near, damageReplies))
+                Dim back As New Threading.Thread(Sub() pump(far, near, damageReplies))
+                back.IsBackground = True
+                back.Start()
                 pump(near, far, Not damageReplies)
             End Sub)
         t.IsBackground = True

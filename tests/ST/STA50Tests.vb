@@ -1,5 +1,6 @@
 Imports ST.STA50
 
+<Collection("ST")>
 Public Class STA50Tests
 
     <Fact>

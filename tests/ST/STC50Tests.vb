@@ -1,5 +1,6 @@
 Imports ST.STC50
 
+<Collection("ST")>
 Public Class STC50Tests
 
     <Fact>

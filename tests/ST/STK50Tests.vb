@@ -1,5 +1,6 @@
 Imports ST.STK50
 
+<Collection("ST")>
 Public Class STK50Tests
 
     <Fact>
