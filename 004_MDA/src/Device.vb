@@ -282,6 +282,55 @@ Public Class GetAlarmsRequest
     End Sub
 End Class
 
+Public Class SetAlarmsRequest
+    Inherits MDARequest
+
+    Private _alarms As List(Of Alarm)
+
+    Public ReadOnly Property Alarms() As List(Of Alarm)
+        Get
+            Return _alarms
+        End Get
+    End Property
+
+    Public Overrides Function ToXMLString() As String
+        Dim xml_fields As New System.Text.StringBuilder()
+
+        xml_fields.Append(vbCrLf)
+        xml_fields.Append(String.Format(" <addr>{0}</addr>", Address))
+        xml_fields.Append(vbCrLf)
+
+        xml_fields.Append(" <alarms>")
+        xml_fields.Append(vbCrLf)
+
+        ' Elements in the shape GetAlarmsResponse reads back; only the time of day is sent.
+        For Each al As Alarm In _alarms
+            xml_fields.Append(String.Format("  <e time=""{0}"" daymask=""{1}""/>", al.AlarmTime.ToString("HH:mm", CultureInfo.InvariantCulture), CByte(al.DayMask)))
+            xml_fields.Append(vbCrLf)
+        Next
+
+        xml_fields.Append(" </alarms>")
+
+        Return String.Format("<SetAlarms>{0}<crc>{1:X4}</crc></SetAlarms>", xml_fields.ToString(), Crc16Ccitt.ComputeChecksum(xml_fields.ToString()))
+    End Function
+
+    Public Overrides ReadOnly Property ResponseType() As System.Type
+        Get
+            Return GetType(BoolResponse)
+        End Get
+    End Property
+
+    Public Sub New(ByVal address As Integer)
+        MyBase.New(address)
+        _alarms = New List(Of Alarm)
+    End Sub
+
+    Public Sub New(ByVal address As Integer, ByVal alarms As Alarm())
+        MyBase.New(address)
+        _alarms = New List(Of Alarm)(alarms)
+    End Sub
+End Class
+
 Public Class GetAllRecordsRequest
     Inherits MDARequest
 

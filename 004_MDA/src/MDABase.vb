@@ -259,3 +259,148 @@ End Class
     End Function
 
 End Class
+
+''' <summary>
+''' Base dei terminali MDA: i comandi, ognuno una richiesta XML e la sua risposta &lt;ans&gt;
+''' (o &lt;exception&gt; se il terminale la rifiuta). Le classi derivate danno il canale.
+''' </summary>
+<DeviceFamily("MDA", 1)> _
+<System.ComponentModel.Description("Bollatrice MDA")> _
+Public MustInherit Class MDABase
+    Inherits Device
+
+#Region "Comandi"
+
+    <DeviceCommand()> _
+    Public Function GetFirmwareVersion() As String
+        Return DirectCast(Send(New GetVersionRequest(Me.Address)), GetVersionResponse).Version
+    End Function
+
+    ''' <summary>Numero dei record non ancora scaricati.</summary>
+    <DeviceCommand()> _
+    Public Function GetCount() As Integer
+        Return DirectCast(Send(New GetCountRequest(Me.Address)), GetCountResponse).Count
+    End Function
+
+    ''' <summary>
+    ''' Scarica i record non ancora scaricati. Con GetCount a zero non invia la richiesta.
+    ''' </summary>
+    <DeviceCommand()> _
+    Public Function GetRecords() As Record()
+        If Me.GetCount() = 0 Then Return New Record() {}
+        Return DirectCast(Send(New GetRecordsRequest(Me.Address)), GetRecordsResponse).Records
+    End Function
+
+    ''' <summary>Il contenuto della memoria dei record, in esadecimale.</summary>
+    <DeviceCommand()> _
+    Public Function GetAllRecords() As String
+        Return DirectCast(Send(New GetAllRecordsRequest(Me.Address)), GetAllRecordsResponse).EEPROMContent
+    End Function
+
+    ''' <summary>Segna come scaricati tutti i record.</summary>
+    <DeviceCommand()> _
+    Public Function ClearPointers() As Boolean
+        Return Success(New ClearDataRequest(Me.Address))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function SetDateTime(ByVal time As Date) As Boolean
+        Return Success(New SetTimeRequest(Me.Address, time))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function GetErrors() As Enums.DeviceErrors
+        Return DirectCast(Send(New GetErrorsRequest(Me.Address)), GetErrorsResponse).Errors
+    End Function
+
+    <DeviceCommand()> _
+    Public Function ClearErrors() As Boolean
+        Return Success(New ClearErrorsRequest(Me.Address))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function SetKeys(ByVal keys As KeyList) As Boolean
+        Return Success(New SetKeysRequest(Me.Address, keys.ToArray()))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function ClearKeys() As Boolean
+        Return Success(New ClearKeysRequest(Me.Address))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function SetAlarms(ByVal alarms As Alarm()) As Boolean
+        Return Success(New SetAlarmsRequest(Me.Address, alarms))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function ClearAlarms() As Boolean
+        Return Success(New ClearAlarmsRequest(Me.Address))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function LoadText(ByVal index As Integer, ByVal text As String) As Boolean
+        Return Success(New LoadTextRequest(Me.Address, index, text))
+    End Function
+
+    ''' <summary>workingDays: 12 mesi di 8 cifre esadecimali, bit j = giorno j+1.</summary>
+    <DeviceCommand()> _
+    Public Function SetWorkingDays(ByVal workingDays As String) As Boolean
+        Return Success(New SetWorkingDaysRequest(Me.Address, workingDays))
+    End Function
+
+    <DeviceCommand()> _
+    Public Function RestoreDefault() As Boolean
+        Return Success(New RestoreDefaultRequest(Me.Address))
+    End Function
+
+#End Region
+
+    Private Function Success(ByVal request As MDARequest) As Boolean
+        Return DirectCast(Send(request), BoolResponse).Success
+    End Function
+
+    ''' <summary>
+    ''' Invia la richiesta e ritorna la sua risposta; un errore di comunicazione o di formato e
+    ''' un &lt;exception&gt; del terminale diventano eccezioni.
+    ''' </summary>
+    Private Function Send(ByVal request As MDARequest) As Response
+        Dim response As Response = SendRequest(request)
+        If TypeOf response Is ExceptionResponse Then
+            Throw DirectCast(response, ExceptionResponse).Exception
+        ElseIf TypeOf response Is DeviceExceptionResponse Then
+            With DirectCast(response, DeviceExceptionResponse)
+                Throw New Exception(String.Format("Il terminale ha rifiutato la richiesta ({0}): {1}", .Type, .Message))
+            End With
+        End If
+        Return response
+    End Function
+
+    ''' <summary>Una risposta è completa al tag di chiusura &lt;/ans&gt; o &lt;/exception&gt;.</summary>
+    Protected Overrides Sub OnPacketComplete(ByVal e As PacketCompleteEventArgs)
+        MyBase.OnPacketComplete(e)
+        Dim rx As List(Of Byte) = e.ReceiveBuffer
+        ' Only the tail is read, as this runs after every byte of the reply.
+        If rx.Count > 0 AndAlso rx(rx.Count - 1) = AscW(">"c) Then
+            Dim n As Integer = Math.Min(rx.Count, 12)
+            Dim tail As String = Util.GetString(rx.GetRange(rx.Count - n, n).ToArray())
+            e.IsComplete = tail.EndsWith("</ans>") OrElse tail.EndsWith("</exception>")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' &lt;ans&gt; diventa la risposta della richiesta, &lt;exception&gt; una
+    ''' DeviceExceptionResponse; SetProperties verifica il CRC.
+    ''' </summary>
+    Protected Overrides Sub OnParseData(ByVal sender As Object, ByVal e As ParseDataEventArgs)
+        MyBase.OnParseData(sender, e)
+        Dim text As String = Util.GetString(e.ReceiveBuffer.ToArray())
+        If text.IndexOf("</ans>") < 0 AndAlso text.IndexOf("</exception>") >= 0 Then
+            e.Response = New DeviceExceptionResponse(Me.Address)
+        Else
+            e.Response = e.Request.CreateResponse()
+        End If
+        e.Response.SetProperties(e.ReceiveBuffer.ToArray())
+    End Sub
+
+End Class
