@@ -5,7 +5,8 @@ Imports Terminal
 
 ''' <summary>
 ''' The MDA jobs as the program calls them, against the terminal stand-in over Ethernet and
-''' RS-485. Each test talks to an address of its own, so its terminal state is its own.
+''' RS-485 (downloads over GSM too). Each test talks to an address of its own, so its terminal
+''' state is its own.
 ''' </summary>
 Public Class MDATests
 
@@ -28,9 +29,16 @@ Public Class MDATests
                 _pair = New PtyPair()
                 Program.Attach(term, _pair.Far)
                 Dev = New MDA485 With {.Address = address, .Config = New MDA485Config(_pair.Near, 9600)}
+            ElseIf kind = "gsm" Then
+                ' The modem stand-in carries the call to the terminal stand-in's TCP port.
+                _pair = New PtyPair()
+                Program.Attach(Program.Create("modem"), _pair.Far & "=127.0.0.1:" & _port)
+                Dev = New MDAGSM With {.Address = address, .Config = New MDAGSMConfig(_pair.Near, 9600, "0123456789")}
             Else
                 Dev = New MDAEthernet With {.Address = address, .Config = New MDAEthernetConfig("127.0.0.1", _port)}
             End If
+            ' As the program does, the line stays open across the commands.
+            Dev.Connect()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -46,7 +54,7 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
+    <Theory, InlineData("ethernet"), InlineData("rs485"), InlineData("gsm")>
     Public Sub CountsAndDownloadsRecords(ByVal kind As String)
         Using l As New Line(kind)
             Assert.Equal(l.Unit.Records.Count, l.Dev.GetCount())
