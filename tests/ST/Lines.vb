@@ -37,6 +37,15 @@ Friend Module Lines
         Return dev
     End Function
 
+    ''' <summary>A device whose modem (the modem stand-in on the pseudo-terminal) dials the stand-in's TCP port.</summary>
+    Public Function Gsm(Of T As {Device, New})(ByVal address As Integer, ByVal pair As PtyPair) As T
+        Terminal.Program.Attach(Terminal.Program.Create("modem"), pair.Far & "=127.0.0.1:" & EthernetPort)
+        Dim dev As New T
+        dev.Address = address
+        dev.Config = New STxGSMConfig(pair.Near, 9600, "0123456789", 3000)
+        Return dev
+    End Function
+
 End Module
 
 ''' <summary>A TCP line to the stand-in that damages one hex digit (the first after type and

@@ -12,6 +12,16 @@ Public Class STA50Tests
     End Sub
 
     <Fact>
+    Public Sub StatusOverGSM()
+        Using pair As New PtyPair
+            Dim dev = Gsm(Of STA50GSM)(1, pair)
+            dev.Connect()
+            Assert.Equal("1122334455667788", dev.GetStatus().LastAccessKey)
+            dev.Disconnect()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FirmwareVersionOverRS485()
         Using pair As New PtyPair
             Assert.Equal("STA50 9.1", Serial(Of STA50RS485)(30, pair).GetFirmwareVersion())

@@ -77,6 +77,16 @@ Public Class STK50Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DownloadOverGSM()
+        Using pair As New PtyPair
+            Dim dev = Gsm(Of STK50GSM)(1, pair)
+            dev.Connect()
+            Assert.Equal({"0123456789ABCDEF", "0123456789ABCDEF", "00000000CAFE0001"}, dev.GetRecords().Select(Function(r) r.Key).ToArray())
+            dev.Disconnect()
+        End Using
+    End Sub
+
     ''' <summary>A reply damaged on the line fails its checksum: the driver throws.</summary>
     <Fact>
     Public Sub DamagedReplyIsReported()
