@@ -120,17 +120,18 @@ Partial Public Class ExampleForm
 
         BeginCommand()
         Try
-            ' Date arguments are year, month, day. Every entry uses year 1, so only day and month
-            ' differ; for example, New Date(1, 12, 25) is 25 December.
-            If dev.SetFestivities(New Date() {New Date(1, 1, 1), _
-                                              New Date(1, 1, 6), _
-                                              New Date(1, 4, 25), _
-                                              New Date(1, 5, 1), _
-                                              New Date(1, 6, 2), _
-                                              New Date(1, 8, 15), _
-                                              New Date(1, 11, 1), _
-                                              New Date(1, 12, 25), _
-                                              New Date(1, 12, 26)}) Then
+            ' Date arguments are year, month, day. The year is not sent, and the driver takes a year
+            ' before 1979 for an empty slot, so every entry uses year 2000; for example,
+            ' New Date(2000, 12, 25) is 25 December.
+            If dev.SetFestivities(New Date() {New Date(2000, 1, 1), _
+                                              New Date(2000, 1, 6), _
+                                              New Date(2000, 4, 25), _
+                                              New Date(2000, 5, 1), _
+                                              New Date(2000, 6, 2), _
+                                              New Date(2000, 8, 15), _
+                                              New Date(2000, 11, 1), _
+                                              New Date(2000, 12, 25), _
+                                              New Date(2000, 12, 26)}) Then
                 msg = "Calendario festività impostato consuccesso"
             Else
                 msg = "Errore impostando il calendario delle festività"
@@ -211,8 +212,8 @@ Partial Public Class ExampleForm
             ' Although it is named wed, this slot covers Monday to Friday; the days are flags
             ' combined with Or. Each slot string is a "start - end" range, and the weekend slot
             ' lists three of them.
-            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Mon Or ST.STA50.Enums.DayOfWeek.Tue Or ST.STA50.Enums.DayOfWeek.Wed Or ST.STA50.Enums.DayOfWeek.Thu Or ST.STA50.Enums.DayOfWeek.Fri, New String() {"13:00 - 18:59"})
-            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Sat Or ST.STA50.Enums.DayOfWeek.Sun, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
+            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, New String() {"13:00 - 18:59"})
+            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
             If dev.SetProtection(New TimeSlot() {sunsat, wed}) Then
                 msg = "Operazione conclusa con successo"
             Else
@@ -233,8 +234,8 @@ Partial Public Class ExampleForm
 
         Try
 
-            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Mon Or ST.STA50.Enums.DayOfWeek.Tue Or ST.STA50.Enums.DayOfWeek.Wed Or ST.STA50.Enums.DayOfWeek.Thu Or ST.STA50.Enums.DayOfWeek.Fri, New String() {"13:00 - 18:59"})
-            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.Sat Or ST.STA50.Enums.DayOfWeek.Sun, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
+            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, New String() {"13:00 - 18:59"})
+            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
             If dev.SetProtection(New TimeSlot() {sunsat, wed}) Then
                 msg = "Operazione conclusa con successo"
             Else

@@ -105,7 +105,7 @@ Namespace STC50
                                     End If
                                 Next
 
-                                Dim packetRes As New ResponsePacket(Enums.DeviceType.STK50, 0I, 0I)
+                                Dim packetRes As New ResponsePacket(ST.Enums.DeviceType.STK50, 0I, 0I)
 
                                 packetRes.RawData = validRecords.ToArray
 
@@ -252,7 +252,10 @@ Namespace STC50
         End Function
 
         Public Overrides Sub SetProperties(ByVal args() As Byte)
-            _records = New List(Of Record)
+            ' Same frames as GetAllRecordsResponse: its parser fills the records.
+            Dim all As New GetAllRecordsResponse(Address)
+            all.SetProperties(args)
+            _records = New List(Of Record)(all.Records)
         End Sub
 
         Public Sub New(ByVal address As Integer)
