@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Net
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports LORVITOR.Serialization
 Imports Obraria.HAL
@@ -11,14 +13,33 @@ Public Class StartTests
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
-    <Fact>
-    Public Sub FormListsTheDriversAndRoundTripsItsSettings()
+    ''' <summary>Shows the form started from the given settings, then closes it; app.config is put back.</summary>
+    Private Shared Sub Run(ByVal settings As Test.AppSettings, ByVal work As Action(Of Form))
         Dim saved = File.ReadAllText("app.config")
         Try
-            Dim stk = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
-            Xml(Of Test.AppSettings).WriteXml(New Test.AppSettings With {.Address = 7, .DeviceType = stk, .IPAddress = "127.0.0.2", .ReadTimeOut = 1500}, "app.config")
+            Xml(Of Test.AppSettings).WriteXml(settings, "app.config")
             Using f As New Test.ExampleForm
                 f.Show()
+                work(f)
+                f.Close()
+            End Using
+            work(Nothing)
+        Finally
+            File.WriteAllText("app.config", saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FormListsTheDriversAndRoundTripsItsSettings()
+        Dim stk = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
+        Run(New Test.AppSettings With {.Address = 7, .DeviceType = stk, .IPAddress = "127.0.0.2", .ReadTimeOut = 1500},
+            Sub(f)
+                If f Is Nothing Then
+                    ' Closing saved them.
+                    Dim back = Xml(Of Test.AppSettings).ReadXml("app.config")
+                    Assert.Equal({"9", stk, "127.0.0.2", "4001", "1500"}, {CStr(back.Address), back.DeviceType, back.IPAddress, back.TCPPort, CStr(back.ReadTimeOut)})
+                    Return
+                End If
                 Assert.StartsWith("Applicazione demo per dispositivi", f.Text)
                 ' Every concrete driver of the parts beside the program is listed (with any other found there).
                 Dim listed = CType(Find(Of ComboBox)(f, "cmbDeviceType").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Value")))
@@ -34,18 +55,25 @@ Public Class StartTests
                 Assert.True(Find(Of GroupBox)(f, "grpEthernet").Enabled)
                 Assert.False(Find(Of GroupBox)(f, "grpSerial").Enabled)
                 Find(Of NumericUpDown)(f, "nudNetworkAddress").Value = 9
-                f.Close()
-            End Using
-            ' Closing saves them.
-            Dim back = Xml(Of Test.AppSettings).ReadXml("app.config")
-            Assert.Equal(9, back.Address)
-            Assert.Equal(stk, back.DeviceType)
-            Assert.Equal("127.0.0.2", back.IPAddress)
-            Assert.Equal("4001", back.TCPPort)
-            Assert.Equal(1500, back.ReadTimeOut)
-        Finally
-            File.WriteAllText("app.config", saved)
-        End Try
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadedStk50RecordsSaveToTheDatabase()
+        ' A terminal stand-in of this test's own, so that no other test has read its records.
+        Dim listener = Terminal.Program.Listen(New Terminal.STTerminal, New IPEndPoint(IPAddress.Loopback, 0))
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Run(New Test.AppSettings With {.DeviceType = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName},
+            Sub(f)
+                If f Is Nothing Then Return
+                ' The port typed in, then the download and save buttons.
+                Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(port)
+                For Each handler In {"configChanged", "btnSTK50Download_Click", "btnSTK50SaveDownloadedDataToDatabase_Click"}
+                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                Next
+                Assert.EndsWith("3 records salvati", Find(Of TextBox)(f, "txtBuffers").Text)
+            End Sub)
+        listener.Stop()
     End Sub
 
 End Class
