@@ -13,8 +13,9 @@ Public Class StartTests
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
-    ''' <summary>Shows the form started from the given settings, then closes it; app.config is put back.</summary>
-    Private Shared Sub Run(ByVal settings As Test.AppSettings, ByVal work As Action(Of Form))
+    ''' <summary>Shows the form started from the given settings, closes it and returns the settings it
+    ''' saved; app.config is put back.</summary>
+    Private Shared Function Run(ByVal settings As Test.AppSettings, ByVal work As Action(Of Form)) As Test.AppSettings
         Dim saved = File.ReadAllText("app.config")
         Try
             Xml(Of Test.AppSettings).WriteXml(settings, "app.config")
@@ -23,23 +24,17 @@ Public Class StartTests
                 work(f)
                 f.Close()
             End Using
-            work(Nothing)
+            Return Xml(Of Test.AppSettings).ReadXml("app.config")
         Finally
             File.WriteAllText("app.config", saved)
         End Try
-    End Sub
+    End Function
 
     <Fact>
     Public Sub FormListsTheDriversAndRoundTripsItsSettings()
         Dim stk = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
-        Run(New Test.AppSettings With {.Address = 7, .DeviceType = stk, .IPAddress = "127.0.0.2", .ReadTimeOut = 1500},
+        Dim back = Run(New Test.AppSettings With {.Address = 7, .DeviceType = stk, .IPAddress = "127.0.0.2", .ReadTimeOut = 1500},
             Sub(f)
-                If f Is Nothing Then
-                    ' Closing saved them.
-                    Dim back = Xml(Of Test.AppSettings).ReadXml("app.config")
-                    Assert.Equal({"9", stk, "127.0.0.2", "4001", "1500"}, {CStr(back.Address), back.DeviceType, back.IPAddress, back.TCPPort, CStr(back.ReadTimeOut)})
-                    Return
-                End If
                 Assert.StartsWith("Applicazione demo per dispositivi", f.Text)
                 ' Every concrete driver of the parts beside the program is listed (with any other found there).
                 Dim listed = CType(Find(Of ComboBox)(f, "cmbDeviceType").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Value")))
@@ -56,6 +51,8 @@ Public Class StartTests
                 Assert.False(Find(Of GroupBox)(f, "grpSerial").Enabled)
                 Find(Of NumericUpDown)(f, "nudNetworkAddress").Value = 9
             End Sub)
+        ' Closing saved them.
+        Assert.Equal({"9", stk, "127.0.0.2", "4001", "1500"}, {CStr(back.Address), back.DeviceType, back.IPAddress, back.TCPPort, CStr(back.ReadTimeOut)})
     End Sub
 
     <Fact>
@@ -65,7 +62,6 @@ Public Class StartTests
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
         Run(New Test.AppSettings With {.DeviceType = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName},
             Sub(f)
-                If f Is Nothing Then Return
                 ' The port typed in, then the download and save buttons.
                 Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(port)
                 For Each handler In {"configChanged", "btnSTK50Download_Click", "btnSTK50SaveDownloadedDataToDatabase_Click"}
