@@ -37,13 +37,6 @@ Public Class DatabaseSchema
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Rows.GetEnumerator()
         End Function
-
-        ' Clone and GetChanges make an empty instance and copy the columns into it.
-        Protected Overrides Function CreateInstance() As DataTable
-            Dim t As DataTable = CType(Activator.CreateInstance(Me.GetType()), DataTable)
-            t.Reset()
-            Return t
-        End Function
     End Class
 
     Public Class OperationsDataTable
