@@ -19,7 +19,10 @@ Public Class StartTests
         Dim saved = File.ReadAllText("app.config")
         Try
             Xml(Of Test.AppSettings).WriteXml(settings, "app.config")
-            Using f As New Test.ExampleForm
+            Using f As New Test.ExampleForm, watchdog As New Timer With {.Interval = 20000}
+                ' An error dialog of the form is closed after a while: the test fails instead of waiting.
+                AddHandler watchdog.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(o) o IsNot f).ToList().ForEach(Sub(o) o.Close())
+                watchdog.Start()
                 f.Show()
                 work(f)
                 f.Close()
@@ -60,7 +63,7 @@ Public Class StartTests
         ' A terminal stand-in of this test's own, so that no other test has read its records.
         Dim listener = Terminal.Program.Listen(New Terminal.STTerminal, New IPEndPoint(IPAddress.Loopback, 0))
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Run(New Test.AppSettings With {.DeviceType = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName},
+        Run(New Test.AppSettings With {.DeviceType = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName, .ReadTimeOut = 5000},
             Sub(f)
                 ' The port typed in, then the download and save buttons.
                 Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(port)
