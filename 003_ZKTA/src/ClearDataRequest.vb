@@ -9,7 +9,11 @@ Public Class ClearDataRequest
     ''' <summary>
     ''' The SDK's ClearData flag for the attendance records.
     ''' </summary>
-    Private Const AttendanceRecords As Integer = 1
+    Protected Overridable ReadOnly Property DataFlag() As Integer
+        Get
+            Return 1
+        End Get
+    End Property
 
     Public Overrides ReadOnly Property ResponseType() As System.Type
         Get
@@ -22,7 +26,7 @@ Public Class ClearDataRequest
     End Sub
 
     Public Overrides Function [Send]() As Obraria.HAL.Response
-        If Device.TheDevice.ClearData(Address, AttendanceRecords) Then
+        If Device.TheDevice.ClearData(Address, DataFlag) Then
             Return New BoolResponse(Address, True)
         End If
         Return LastError()
