@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports LORVITOR.Serialization
 Imports Obraria.HAL
 
