@@ -10,12 +10,6 @@ Namespace Plugin
             _type = type
         End Sub
 
-        Public ReadOnly Property Assembly() As System.Reflection.Assembly
-            Get
-                Return _assembly
-            End Get
-        End Property
-
         Public ReadOnly Property Type() As System.Type
             Get
                 Return _type
