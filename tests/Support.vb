@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net
-Imports System.Net.Sockets
 
 ''' <summary>A pseudo-terminal pair made by socat: the driver opens Near, a stand-in serves Far.</summary>
 Public NotInheritable Class PtyPair
