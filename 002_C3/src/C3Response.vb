@@ -19,14 +19,7 @@ End Class
 Public Class DeviceExceptionResponse
     Inherits C3Response
 
-    Private ReadOnly _code As Integer
     Private ReadOnly _message As String
-
-    Public ReadOnly Property Code() As Integer
-        Get
-            Return _code
-        End Get
-    End Property
 
     Public ReadOnly Property Message() As String
         Get
@@ -36,7 +29,6 @@ Public Class DeviceExceptionResponse
 
     Public Sub New(ByVal address As Integer, ByVal code As Integer, ByVal message As String)
         MyBase.New(address)
-        _code = code
         _message = message
     End Sub
 

@@ -1,21 +1,8 @@
 ''' <summary>
-''' Typed dataset holding the C3 records as a table, one row per Record.
+''' Holds the table of the C3 records, one row per Record.
 ''' </summary>
 Public Class RecordTableSchema
     Inherits DataSet
-
-    Private ReadOnly _c3Record As New C3RecordDataTable
-
-    Public ReadOnly Property C3Record() As C3RecordDataTable
-        Get
-            Return _c3Record
-        End Get
-    End Property
-
-    Public Sub New()
-        Me.DataSetName = "RecordTableSchema"
-        Me.Tables.Add(_c3Record)
-    End Sub
 
     Public Class C3RecordDataTable
         Inherits DataTable

@@ -8,12 +8,6 @@ Public Class GetStatusRequest
 
     Private ReadOnly _register As StatusRegisters
 
-    Public ReadOnly Property Register() As StatusRegisters
-        Get
-            Return _register
-        End Get
-    End Property
-
     Public Overrides ReadOnly Property ResponseType() As System.Type
         Get
             Return GetType(IntResponse)

@@ -16,12 +16,6 @@ Public Class SetSecuritySettingsRequest
 
     Private ReadOnly _dataset As SecuritySettingsSchema
 
-    Public ReadOnly Property Dataset() As SecuritySettingsSchema
-        Get
-            Return _dataset
-        End Get
-    End Property
-
     Public Overrides ReadOnly Property ResponseType() As System.Type
         Get
             Return GetType(BoolResponse)

@@ -5,12 +5,6 @@ Public Class SetTimeRequest
 
     Private ReadOnly _time As DateTime
 
-    Public ReadOnly Property Time() As DateTime
-        Get
-            Return _time
-        End Get
-    End Property
-
     Public Overrides ReadOnly Property ResponseType() As System.Type
         Get
             Return GetType(BoolResponse)

@@ -25,9 +25,6 @@ Public Class IntResponse
         End Get
     End Property
 
-    Public Sub New(ByVal address As Integer)
-        MyBase.New(address)
-    End Sub
     Public Sub New(ByVal address As Integer, ByVal value As Integer)
         MyBase.New(address)
         _value = value
@@ -47,9 +44,6 @@ Public Class BoolResponse
         End Get
     End Property
 
-    Public Sub New(ByVal address As Integer)
-        MyBase.New(address)
-    End Sub
     Public Sub New(ByVal address As Integer, ByVal value As Boolean)
         MyBase.New(address)
         _success = value
@@ -69,9 +63,6 @@ Public Class GetVersionResponse
         End Get
     End Property
 
-    Public Sub New(ByVal address As Integer)
-        MyBase.New(address)
-    End Sub
     Public Sub New(ByVal address As Integer, ByVal ver As String)
         MyBase.New(address)
         _version = ver
@@ -91,9 +82,6 @@ Public Class GetErrorsResponse
         End Get
     End Property
 
-    Public Sub New(ByVal address As Integer)
-        MyBase.New(address)
-    End Sub
     Public Sub New(ByVal address As Integer, ByVal errors As DeviceErrors)
         MyBase.New(address)
         _errors = errors

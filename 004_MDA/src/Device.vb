@@ -287,12 +287,6 @@ Public Class SetAlarmsRequest
 
     Private _alarms As List(Of Alarm)
 
-    Public ReadOnly Property Alarms() As List(Of Alarm)
-        Get
-            Return _alarms
-        End Get
-    End Property
-
     Public Overrides Function ToXMLString() As String
         Dim xml_fields As New System.Text.StringBuilder()
 
@@ -319,11 +313,6 @@ Public Class SetAlarmsRequest
             Return GetType(BoolResponse)
         End Get
     End Property
-
-    Public Sub New(ByVal address As Integer)
-        MyBase.New(address)
-        _alarms = New List(Of Alarm)
-    End Sub
 
     Public Sub New(ByVal address As Integer, ByVal alarms As Alarm())
         MyBase.New(address)
