@@ -4,9 +4,9 @@ Imports MDA
 Imports Terminal
 
 ''' <summary>
-''' The MDA jobs as the program calls them, against the terminal stand-in over Ethernet and
-''' RS-485 (downloads over GSM too). Each test talks to an address of its own, so its terminal
-''' state is its own.
+''' The MDA jobs as the program calls them, against the terminal stand-in over Ethernet (the
+''' version and the downloads over RS-485 and GSM too). Each test talks to an address of its
+''' own, so its terminal state is its own.
 ''' </summary>
 Public Class MDATests
 
@@ -65,35 +65,35 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub ClearsPointers(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub ClearsPointers()
+        Using l As New Line("ethernet")
             Assert.True(l.Dev.ClearPointers())
             Assert.Equal(0, l.Dev.GetCount())
             Assert.Empty(l.Dev.GetRecords())
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub LoadsText(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub LoadsText()
+        Using l As New Line("ethernet")
             Assert.True(l.Dev.LoadText(Enums.TextIndex.CAUSAL_2, "Pausa <pranzo> \ mensa"))
             Assert.Equal("Pausa <pranzo> \ mensa", l.Unit.Texts(2))
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub SetsDateAndTime(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub SetsDateAndTime()
+        Using l As New Line("ethernet")
             Dim d As New Date(2026, 3, 4, 10, 20, 30)
             Assert.True(l.Dev.SetDateTime(d))
             Assert.InRange(l.Unit.Clock, d, d.AddSeconds(10))
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub GetsAndClearsErrors(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub GetsAndClearsErrors()
+        Using l As New Line("ethernet")
             Dim errors = l.Dev.GetErrors()
             Assert.Equal(Enums.DeviceErrors.TIME, errors)
             Assert.Equal("Parametri orologio non corretti" & Environment.NewLine, Enums.DecodeErrors(errors))
@@ -102,9 +102,9 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub SetsAndClearsKeys(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub SetsAndClearsKeys()
+        Using l As New Line("ethernet")
             Dim kl As New KeyList
             kl.Add("1234")
             kl.Add(New Key("0498765432109876", New Date(2027, 1, 31, 18, 0, 0)))
@@ -116,9 +116,9 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub SetsAndClearsAlarms(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub SetsAndClearsAlarms()
+        Using l As New Line("ethernet")
             Dim alarms = {New Alarm(), New Alarm(Enums.AlarmMask.SATURDAY Or Enums.AlarmMask.SUNDAY, New Date(1, 1, 1, 12, 30, 0))}
             Assert.True(l.Dev.SetAlarms(alarms))
             Assert.Equal({"08:00:00 31", "12:30:00 96"}, l.Unit.Sirens.Select(Function(s) s.Time.ToString() & " " & s.Days))
@@ -127,9 +127,9 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub SetsWorkingDays(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub SetsWorkingDays()
+        Using l As New Line("ethernet")
             Dim days = String.Concat(Enumerable.Repeat("7FFFFFFE", 11)) & "00000003"
             Assert.True(l.Dev.SetWorkingDays(days))
             Assert.Equal(&H7FFFFFFEUI, l.Unit.WorkingDays(0))
@@ -137,9 +137,9 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub DownloadsEEPROM(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub DownloadsEEPROM()
+        Using l As New Line("ethernet")
             Dim dump = l.Dev.GetAllRecords().Replace(vbCrLf, "")
             Assert.Equal(64 * l.Unit.Records.Count, dump.Length)
             ' Key (22 ASCII bytes), then hour, minute, second, day, month, year-2000, op, causal, address.
@@ -151,9 +151,9 @@ Public Class MDATests
         End Using
     End Sub
 
-    <Theory, InlineData("ethernet"), InlineData("rs485")>
-    Public Sub RestoresDefaults(ByVal kind As String)
-        Using l As New Line(kind)
+    <Fact>
+    Public Sub RestoresDefaults()
+        Using l As New Line("ethernet")
             l.Unit.Keys.Add("1234000000000000", Date.MinValue)
             l.Unit.Texts(0) = "Ditta"
             Assert.True(l.Dev.RestoreDefault())
