@@ -8,6 +8,12 @@ Imports Obraria.HAL
 <Collection("App")>
 Public Class StartTests
 
+    Shared Sub New()
+        ' The test threads pump no messages: a device's completion must not be posted to the
+        ' thread that happened to create the first form.
+        WindowsFormsSynchronizationContext.AutoInstall = False
+    End Sub
+
     Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
