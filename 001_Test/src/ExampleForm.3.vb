@@ -411,6 +411,8 @@ Partial Public Class ExampleForm
         If Not cmbDeviceType.SelectedValue Is Nothing AndAlso TypeOf cmbDeviceType.SelectedValue Is String Then
             SetDevice(cmbDeviceType.SelectedValue.ToString())
             UpdateUI()
+            ' UpdateUI has put the type's port in the box: the config is built again from the controls.
+            configChanged(sender, e)
         End If
     End Sub
 

@@ -64,6 +64,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnotherEthernetTypeTakesThePortShown()
+        Run(New Test.AppSettings With {.DeviceType = GetType(MDA.MDAEthernet).AssemblyQualifiedName},
+            Sub(f)
+                Find(Of ComboBox)(f, "cmbDeviceType").SelectedValue = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
+                Dim dev = CType(f.GetType().GetField("_dev", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Device)
+                Assert.Equal(Find(Of MaskedTextBox)(f, "txtEthPort").Text, CStr(DirectCast(dev.Config, ST.STxEthernetConfig).Port))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DownloadedStk50RecordsSaveToTheDatabase()
         ' A terminal stand-in of this test's own, so that no other test has read its records.
         Dim listener = Terminal.Program.Listen(New Terminal.STTerminal, New IPEndPoint(IPAddress.Loopback, 0))
