@@ -642,7 +642,6 @@ Partial Class ExampleForm
         'cmbComPhoneNumber
         '
         Me.cmbComPhoneNumber.FormattingEnabled = True
-        Me.cmbComPhoneNumber.Items.AddRange(New Object() {"9600", "19200", "38400", "57600", "115200"})
         Me.cmbComPhoneNumber.Location = New System.Drawing.Point(82, 3)
         Me.cmbComPhoneNumber.Name = "cmbComPhoneNumber"
         Me.cmbComPhoneNumber.Size = New System.Drawing.Size(121, 21)
