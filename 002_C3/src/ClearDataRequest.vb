@@ -31,8 +31,8 @@ Public Class ClearDataRequest
            Dim condition As String
            condition = "*"
            ' With one lock every record belongs to that door, so "*" clears everything. With more
-           ' locks only the DoorId rows are deleted.
-           If CInt(params(Enums.Parameters.LockCount)) > 1 Then 'E' una centralina ORACLE
+           ' locks, or when the lock count could not be read, only the DoorId rows are deleted.
+           If params.Count <> 1 OrElse CInt(params(Enums.Parameters.LockCount)) > 1 Then 'E' una centralina ORACLE
                condition = "DoorID=" & Me.DoorId
            End If
 
