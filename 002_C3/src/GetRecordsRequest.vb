@@ -21,6 +21,10 @@ Public Class GetRecordsRequest
            'Lettura parametri
            Dim params As ParamCollection = Plcommpro.GetParams(deviceHandle, Enums.Parameters.LockCount)
 
+           If params.Count = 0 Then
+               Return New DeviceExceptionResponse(Me.Address, 0, "Impossibile leggere il numero di porte della centralina")
+           End If
+
            'Controllo DoorId
            If params.Count = 1 AndAlso Me.DoorId > CInt(params(Enums.Parameters.LockCount)) Then
                Return New DeviceExceptionResponse(Me.Address, 0, "L'id della porta deve essere minore o uguale a " & CInt(params(Enums.Parameters.LockCount)))
