@@ -150,8 +150,8 @@ Public Class GetSecuritySettingsRequest
            Next
 
            'Diritto d'accesso
-           Dim chiaviautorizzazioni As System.Data.DataTable = Plcommpro.GetData(deviceHandle, Enums.TableNames.userauthorize, "DoorID=" & Me.DoorId)
-           ' Authorizations are filtered by DoorID=DoorId even on a single-lock panel.
+           Dim chiaviautorizzazioni As System.Data.DataTable = Plcommpro.GetData(deviceHandle, Enums.TableNames.userauthorize, "AuthorizeDoorId=" & Me.DoorId)
+           ' Authorizations are filtered by AuthorizeDoorId=DoorId even on a single-lock panel.
            Dim chiaveautorizzazione As SecuritySettingsSchema.Key_AuthorizationsRow
            For Each row As DataRow In chiaviautorizzazioni.Rows
                chiaveautorizzazione = dataset.Key_Authorizations.NewKey_AuthorizationsRow()

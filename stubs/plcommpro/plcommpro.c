@@ -13,8 +13,7 @@
  * - Tables user, userauthorize, timezone, transaction; transactions are seeded from
  *   transaction.txt (beside this file; Time_second may be written as "YYYY-MM-DD HH:MM:SS").
  *   Filters and deletions are "Field=value" conditions (tab or comma separated, a line each for
- *   deletions, "*" for all rows); a field matches a column of that name or ending in it, so
- *   DoorID matches AuthorizeDoorId.
+ *   deletions, "*" for all rows); a field names a column.
  * - Errors are negative return values, the last one per thread is kept for PullLastError.
  */
 #include <stdio.h>
@@ -93,15 +92,10 @@ static time_t unpack(long v)
 
 /* ---- tables ---- */
 
-static int column(table_t *t, const char *name, int loose)
+static int column(table_t *t, const char *name)
 {
     for (int i = 0; i < t->ncol; i++)
         if (!strcasecmp(t->col[i], name)) return i;
-    size_t n = strlen(name);
-    for (int i = 0; loose && i < t->ncol; i++) {
-        size_t m = strlen(t->col[i]);
-        if (m > n && !strcasecmp(t->col[i] + m - n, name)) return i;
-    }
     return -1;
 }
 
@@ -140,7 +134,7 @@ static void row_delete(table_t *t, int i)
 /* Parses "Field=value" pairs split by any of seps into column indexes and values. */
 typedef struct { int n; int col[MAXCOL]; char val[MAXCOL][64]; } cond_t;
 
-static int parse_pairs(table_t *t, const char *text, const char *seps, int loose, cond_t *c)
+static int parse_pairs(table_t *t, const char *text, const char *seps, cond_t *c)
 {
     char buf[4096], *save, *tok;
     c->n = 0;
@@ -149,7 +143,7 @@ static int parse_pairs(table_t *t, const char *text, const char *seps, int loose
         char *eq = strchr(tok, '=');
         if (!eq) { if (!strcmp(tok, "*")) continue; return -101; }
         *eq = 0;
-        int col = column(t, tok, loose);
+        int col = column(t, tok);
         if (col < 0) return -101;
         if (c->n == MAXCOL) return -102;
         c->col[c->n] = col;
@@ -176,7 +170,7 @@ static void seed_transactions(table_t *t)
         if (!line[0] || line[0] == '#') continue;
         if (!n) {                                   /* header: the column names */
             for (tok = strtok_r(line, ",", &save); tok && n < MAXCOL; tok = strtok_r(NULL, ",", &save))
-                map[n++] = column(t, tok, 0);
+                map[n++] = column(t, tok);
             continue;
         }
         row_t *r = row_add(t);
@@ -380,7 +374,7 @@ int GetDeviceDataCount(void *h, const char *tablename, const char *filter, const
     panel_t *p; table_t *t; cond_t c;
     int rc = enter(h, tablename, &p, &t), n = 0;
     (void)options;
-    if (rc || (rc = parse_pairs(t, filter ? filter : "", "\t,", 1, &c))) return leave(rc);
+    if (rc || (rc = parse_pairs(t, filter ? filter : "", "\t,", &c))) return leave(rc);
     for (int i = 0; i < t->nrow; i++) n += matches(&t->rows[i], &c);
     return leave(n);
 }
@@ -393,7 +387,7 @@ int GetDeviceData(void *h, char *buffer, int size, const char *tablename, const 
     int rc = enter(h, tablename, &p, &t), n = 0;
     size_t len = 0;
     (void)fields; (void)options;
-    if (rc || (rc = parse_pairs(t, filter ? filter : "", "\t,", 1, &c))) return leave(rc);
+    if (rc || (rc = parse_pairs(t, filter ? filter : "", "\t,", &c))) return leave(rc);
     for (int i = -1; i < t->nrow; i++) {
         if (i >= 0 && !matches(&t->rows[i], &c)) continue;
         for (int k = 0; k < t->ncol; k++) {
@@ -421,7 +415,7 @@ int SetDeviceData(void *h, const char *tablename, const char *data, const char *
     copy = strdup(data ? data : "");
     for (line = strtok_r(copy, "\r\n", &save); line && !rc; line = strtok_r(NULL, "\r\n", &save)) {
         cond_t v, key = {0};
-        if ((rc = parse_pairs(t, line, "\t", 0, &v))) break;
+        if ((rc = parse_pairs(t, line, "\t", &v))) break;
         for (int i = 0; i < v.n; i++) {
             snprintf(name, sizeof name, ",%s,", t->col[v.col[i]]);
             if (strstr(keys, name)) {
@@ -450,7 +444,7 @@ int DeleteDeviceData(void *h, const char *tablename, const char *data, const cha
     copy = strdup(data && data[0] ? data : "*");
     for (line = strtok_r(copy, "\r\n", &save); line && !rc; line = strtok_r(NULL, "\r\n", &save)) {
         cond_t c;
-        if ((rc = parse_pairs(t, line, "\t,", 1, &c))) break;
+        if ((rc = parse_pairs(t, line, "\t,", &c))) break;
         for (int i = t->nrow - 1; i >= 0; i--)
             if (matches(&t->rows[i], &c)) row_delete(t, i);
     }
