@@ -92,14 +92,11 @@ Class Plcommpro
     ''' </summary>
     Public Shared Function SetParams(handle As IntPtr, params As ParamCollection) As Boolean
 
-        Dim n As Integer
         Dim parstr As String
         Dim retval As Integer
-        Dim i As Integer = 0
 
         If Not handle = IntPtr.Zero Then
 
-            n = params.Count
             parstr = ""
 
             ' Only a real DateTime is converted, and it is replaced in the caller's collection, so
@@ -110,14 +107,13 @@ Class Plcommpro
 
             For Each par As KeyValuePair(Of Parameters, Object) In params
                 If Not IsReadOnlyParameter(par.Key) Then
-                    parstr += ParameterName(par.Key) & "=" & par.Value.ToString
-                    If i < n - 1 Then
+                    If parstr <> "" Then
                         parstr += ","
                     End If
+                    parstr += ParameterName(par.Key) & "=" & par.Value.ToString
                 Else
                     Debug.WriteLine("Il parametro " & par.Key.ToString & " non è scrivibile")
                 End If
-                i += 1
             Next
 
             retval = SetDeviceParam(handle, parstr)
