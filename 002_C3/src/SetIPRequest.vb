@@ -49,7 +49,7 @@ Public Class SetIPRequest
            MyBase.New(address)
            _ip = System.Net.IPAddress.Parse(ip)
            If gateway = "" Then
-               _gateway = System.Net.IPAddress.Loopback
+               _gateway = Nothing
            Else
                _gateway = System.Net.IPAddress.Parse(gateway)
            End If
@@ -62,7 +62,9 @@ Public Class SetIPRequest
            ' All three addresses go to the device in one SetParams call.
            params.Add(Enums.Parameters.IPAddress, _ip)
            params.Add(Enums.Parameters.NetMask, _netmask)
-           params.Add(Enums.Parameters.GATEIPAddress, _gateway)
+           If _gateway IsNot Nothing Then
+               params.Add(Enums.Parameters.GATEIPAddress, _gateway)
+           End If
 
            If Plcommpro.SetParams(deviceHandle, params) Then
                Return New BoolResponse(Me.Address, True)

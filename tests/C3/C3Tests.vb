@@ -84,7 +84,7 @@ Public Class C3Tests
         Dim dev = NewPanel()
         Assert.True(dev.SetIP("10.1.2.3", "255.255.0.0", ""))
         Dim p = dev.GetParams(Enums.Parameters.IPAddress, Enums.Parameters.NetMask, Enums.Parameters.GATEIPAddress)
-        Assert.Equal({"10.1.2.3", "255.255.0.0", "127.0.0.1"}, {p(Enums.Parameters.IPAddress), p(Enums.Parameters.NetMask), p(Enums.Parameters.GATEIPAddress)})
+        Assert.Equal({"10.1.2.3", "255.255.0.0", "0.0.0.0"}, {p(Enums.Parameters.IPAddress), p(Enums.Parameters.NetMask), p(Enums.Parameters.GATEIPAddress)})
 
         ' By MAC, over the broadcast: the stand-in's panel on port P has MAC 02:00:00:00:PH:PL.
         Dim port = DirectCast(dev.Config, C3EthernetConfig).Port
