@@ -13,10 +13,8 @@ Module Util
 
     Public Function GetString(buf As Byte()) As String
 
-        ' The Static builder is shared by every call, including concurrent ones.
-        Static sb As New StringBuilder
-
-        sb.Length = 0
+        ' Each call uses its own builder, so concurrent calls do not interfere.
+        Dim sb As New StringBuilder
         For Each b As Byte In buf
             If IsPrint(b) Then
                 ' Each byte becomes the character with the same code.

@@ -265,11 +265,11 @@ MustInherit Class Packet
     End Property
 
     ''' <summary>
-    ''' Gives two uppercase hex characters, high nibble first, e.g. &amp;H3C gives "3C". The
-    ''' returned array is the same Static buffer on every call and is overwritten by the next one.
+    ''' Gives two uppercase hex characters, high nibble first, e.g. &amp;H3C gives "3C". Each
+    ''' call returns a new array.
     ''' </summary>
     Protected Shared Function ByteToASCII(ByVal b As Byte) As Byte()
-        Static tmp(1) As Byte
+        Dim tmp(1) As Byte
         Dim c As Byte
 
         c = b And &HF

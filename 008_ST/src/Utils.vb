@@ -15,12 +15,11 @@ Module Utils
     End Function
 
     ''' <summary>
-    ''' Uppercase hex with the high nibble first, so &amp;H3A gives the bytes of "3A". The Static
-    ''' array is shared by all calls, so the next call overwrites each result and callers must copy
-    ''' it first.
+    ''' Uppercase hex with the high nibble first, so &amp;H3A gives the bytes of "3A". Each call
+    ''' returns a new array.
     ''' </summary>
     Public Function ByteToASCII(ByVal b As Byte) As Byte()
-        Static out(1) As Byte
+        Dim out(1) As Byte
 
         Dim t As Byte
         t = b And Convert.ToByte("0F", 16)
