@@ -27,13 +27,13 @@ Public Module Enums
     Public Function DecodeErrors(ByVal err As DeviceErrors) As String
 
         Select Case err
-            ' ERROR_DATA_LENGTH is not listed here, so it goes through the bit tests.
+            ' ERROR_DATA_LENGTH is listed here, so it is described without the bit tests.
             Case DeviceErrors.ERR_INVALID_PARAM, _
                  DeviceErrors.ERR_NO_DATA, _
                  DeviceErrors.ERROR_IO, _
                  DeviceErrors.ERROR_NO_SPACE, _
                  DeviceErrors.ERROR_NOT_INIT, _
-                 DeviceErrors.ERROR_NOT_INIT, _
+                 DeviceErrors.ERROR_DATA_LENGTH, _
                  DeviceErrors.ERROR_SIZE, _
                  DeviceErrors.ERROR_UNSUPPORT, _
                  DeviceErrors.SUCCESSED
