@@ -70,9 +70,9 @@ End Class
     Inherits System.Collections.Generic.List(Of Key)
     Public Overloads Function Contains(ByVal keyCode As String) As Boolean
         For Each k In Me
-            ' This compares against the stored padded code, so an unpadded argument such as
-            ' "1234" does not match a key created from "1234".
-            If (k.KeyCode = keyCode) Then
+            ' The argument is padded the same way as the stored code, so "1234" matches a
+            ' key created from "1234".
+            If (keyCode IsNot Nothing AndAlso k.KeyCode = keyCode.PadRight(16, "0"c)) Then
                 Return True
             End If
         Next
