@@ -143,6 +143,8 @@ Public Class DeviceMonitor
   ''' </summary>
   Public Sub Clear()
     _buffer.Clear()
+    _txAdding = False
+    _rxAdding = False
   End Sub
 
   ''' <summary>
