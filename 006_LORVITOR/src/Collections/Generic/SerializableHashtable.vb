@@ -24,11 +24,19 @@ Namespace Collections.Generic
 
             Dim xmlSerial As New XmlSerializer(GetType(Entry()), New System.Type() {GetType(Entry)})
 
+            Dim wasEmpty As Boolean = reader.IsEmptyElement
+
             ' This moves past the wrapper start element so the serializer starts at the array
             ' element.
             reader.Read()
 
+            If wasEmpty Then
+                Return
+            End If
+
             Dim entries As Entry() = DirectCast(xmlSerial.Deserialize(reader), Entry())
+
+            reader.ReadEndElement()
 
             If entries Is Nothing Then
                 Return
