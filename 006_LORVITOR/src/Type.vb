@@ -33,23 +33,22 @@ Public Class Type
 	''' <param name="ignoreCase">Whether the case of the type name is ignored</param>
 	Public Shared Function [GetType](ByVal typeName As String, ByVal throwOnError As Boolean, ByVal ignoreCase As Boolean) As System.Type
 
-		' When throwOnError is True, a miss here throws before the other assemblies are
-		' searched.
-		Dim result As System.Type = System.Type.GetType(typeName, throwOnError, ignoreCase)
+		' Misses do not throw here, so the other assemblies are still searched.
+		Dim result As System.Type = System.Type.GetType(typeName, False, ignoreCase)
 
 		If result IsNot Nothing Then
 			Return result
 		End If
 
 		' search in entry assembly
-		result = Assembly.GetEntryAssembly().GetType(typeName, throwOnError, ignoreCase)
+		If Assembly.GetEntryAssembly() IsNot Nothing Then result = Assembly.GetEntryAssembly().GetType(typeName, False, ignoreCase)
 
 		If result IsNot Nothing Then
 			Return result
 		End If
 
 		' search in exectuting assembly
-		result = Assembly.GetExecutingAssembly().GetType(typeName, throwOnError, ignoreCase)
+		result = Assembly.GetExecutingAssembly().GetType(typeName, False, ignoreCase)
 
 		If result IsNot Nothing Then
 			Return result
@@ -58,13 +57,16 @@ Public Class Type
 		' search in all current domain assemblies
 		For Each asm As Assembly In AppDomain.CurrentDomain.GetAssemblies()
 			' The first assembly in the domain's load order that has a matching name wins.
-			result = asm.GetType(typeName, throwOnError, ignoreCase)
+			result = asm.GetType(typeName, False, ignoreCase)
 			If result IsNot Nothing Then
 				Return result
 			End If
 		Next asm
 
-		' This is reached only when throwOnError is False and no assembly knows the name.
+		' This is reached only when no assembly knows the name.
+		If throwOnError Then
+			Return System.Type.GetType(typeName, True, ignoreCase)
+		End If
 		Return Nothing
 
 	End Function
