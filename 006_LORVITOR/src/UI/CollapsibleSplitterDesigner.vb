@@ -6,6 +6,7 @@ Class CollapsibleSplitterDesigner
     ''' Drops these three properties so the designer's property grid does not offer them.
     ''' </summary>
     Protected Overrides Sub PreFilterProperties(ByVal properties As System.Collections.IDictionary)
+        MyBase.PreFilterProperties(properties)
         properties.Remove("IsCollapsed")
         properties.Remove("BorderStyle")
         properties.Remove("Size")
