@@ -135,14 +135,14 @@ DefaultValue(DecimalPlacesDefault)> Public Property DecimalPlaces() As Integer
 
             ElseIf e.KeyChar = "-" OrElse e.KeyChar = System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator Then
 
-                If box.Text.IndexOf(e.KeyChar) <> -1 Then
+                If box.Text.IndexOf(e.KeyChar) <> -1 OrElse (places = 0 AndAlso e.KeyChar <> "-"c) Then
                     e.Handled = True
                 End If
 
             ElseIf Not Char.IsDigit(e.KeyChar) AndAlso e.KeyChar <> ChrW(System.Windows.Forms.Keys.Back) Then
                 e.Handled = True
 
-            ElseIf Char.IsDigit(e.KeyChar) AndAlso IsOverRange(box.Text & e.KeyChar.ToString(), limit) Then
+            ElseIf Char.IsDigit(e.KeyChar) AndAlso IsOverRange(box.Text.Remove(box.SelectionStart, box.SelectionLength).Insert(box.SelectionStart, e.KeyChar.ToString()), limit) Then
                 e.Handled = True
             End If
         End If
@@ -157,12 +157,14 @@ DefaultValue(DecimalPlacesDefault)> Public Property DecimalPlaces() As Integer
             Return False
         End If
 
-        ' Only an OverflowException, meaning a value beyond Decimal, counts as over range. Other
-        ' parse exceptions are not caught here.
+        ' An OverflowException, meaning a value beyond Decimal, counts as over range. Text that
+        ' is not a number is not over range.
         Try
             number = Decimal.Parse(input)
         Catch ex
             Return True
+        Catch formatError As FormatException
+            Return False
         End Try
 
         Select Case limit
