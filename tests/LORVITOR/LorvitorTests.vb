@@ -145,8 +145,11 @@ Public Class LorvitorTests
         Try
             Dim numeric As New KeyNumeric With {.RangeLimit = TextBoxNumeric.RangeLimits.Byte}
             numeric.Text = "25"
+            numeric.SelectionStart = 2
             Assert.True(numeric.Press("5"c))
             Assert.False(numeric.Press("6"c))
+            numeric.SelectAll()
+            Assert.True(numeric.Press("6"c))
             Assert.False(numeric.Press("."c))
             Assert.False(numeric.Press("a"c))
             Assert.True(numeric.Press(ControlChars.Back))
@@ -161,6 +164,7 @@ Public Class LorvitorTests
             Assert.True(text.Press("a"c))
             text.RangeLimit = LORVITOR.UI.TextBox.RangeLimits.Short
             text.Text = "-3276"
+            text.SelectionStart = 5
             Assert.True(text.Press("8"c))
             Assert.False(text.Press("9"c))
             Assert.False(text.Press("a"c))

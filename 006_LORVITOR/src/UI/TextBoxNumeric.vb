@@ -178,8 +178,8 @@ Namespace UI
         End Sub
 
         ''' <summary>
-        ''' Text must parse as a Decimal in the current culture; only overflow is caught and
-        ''' reported as over range.
+        ''' Text that does not parse as a Decimal in the current culture is not over range;
+        ''' overflow is caught and reported as over range.
         ''' </summary>
         Public Shared Function IsOverRange(ByVal text As String, ByVal rangeLimit As RangeLimits) As Boolean
             Dim number As Decimal
@@ -194,6 +194,9 @@ Namespace UI
                 Catch ex As OverflowException
                     e = ex
                     IsOverRange = True
+                    Return IsOverRange
+                Catch ex As FormatException
+                    IsOverRange = False
                     Return IsOverRange
                 End Try
                 Select Case rangeLimit
@@ -262,7 +265,7 @@ Namespace UI
             If (value = String.Empty OrElse Not IsNumeric(value)) Then
                 StringToDecimal = 0
             Else
-                StringToDecimal = System.Convert.ToDecimal(value)
+                StringToDecimal = CDec(value)
             End If
         End Function
 
@@ -302,7 +305,7 @@ Namespace UI
             ' The check ignores the caret, so a minus can land mid-text; the first check then
             ' blocks further input.
             If ((CStr(e.KeyChar) = "-") OrElse (CStr(e.KeyChar) = NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)) Then
-                If (textBox.Text.IndexOf(e.KeyChar, 0) <> -1) Then
+                If (textBox.Text.IndexOf(e.KeyChar, 0) <> -1) OrElse ((decimalPlaces = 0) AndAlso (CStr(e.KeyChar) = NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)) Then
                     e.Handled = True
                     Beep()
                     Return
@@ -310,10 +313,10 @@ Namespace UI
             Else
                 If ((Char.IsDigit(e.KeyChar)) OrElse (e.KeyChar = ControlChars.Back)) Then
                     If (Char.IsDigit(e.KeyChar)) Then
-                        ' The candidate is the current text with the digit appended at the end,
-                        ' ignoring caret and selection; e.g. "25" plus "6" exceeds Byte and is
+                        ' The candidate is the current text with the selection replaced by the
+                        ' digit at the caret; e.g. "25" plus "6" at the end exceeds Byte and is
                         ' rejected.
-                        If (TextBoxNumeric.IsOverRange(textBox.Text + e.KeyChar.ToString(), rangeLimit)) Then
+                        If (TextBoxNumeric.IsOverRange(textBox.Text.Remove(textBox.SelectionStart, textBox.SelectionLength).Insert(textBox.SelectionStart, e.KeyChar.ToString()), rangeLimit)) Then
                             e.Handled = True
                             Beep()
                         End If
