@@ -124,8 +124,10 @@ Public Module Utils
             ' Merge matches rows by primary key, so with a key a matching row is updated
             ' instead of a new one added.
             dataTable.Merge(dt)
-            ' Requires an existing SelectedValue binding on the combo box.
-            comboBox.DataBindings("SelectedValue").NullValue = valueMemberNullValue
+            ' Applies only when the combo box has a SelectedValue binding.
+            If comboBox.DataBindings("SelectedValue") IsNot Nothing Then
+                comboBox.DataBindings("SelectedValue").NullValue = valueMemberNullValue
+            End If
         End If
     End Sub
 
