@@ -41,9 +41,9 @@ Public Class Database
    Private Class CompareDatasetTables
       Implements System.Collections.IComparer
       ''' <summary>
-      ''' Places a parent before its direct child, judged only by the DataSet's ChildRelations.
-      ''' Tables with no direct relation compare as equal, so their relative order is left to
-      ''' Array.Sort.
+      ''' Places a parent before its direct child, judged by the DataSet's ChildRelations.
+      ''' Tables with no direct relation are ordered by their depth in the ParentRelations
+      ''' chain, so every parent comes before its descendants.
       ''' </summary>
       Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
          Dim t1 As DataTable = CType(x, DataTable)
@@ -54,7 +54,19 @@ Public Class Database
          ElseIf CheckRelation(t2, t1) Then
             Return 1
          End If
-         Return 0
+         Return Depth(t1, New System.Collections.Generic.List(Of DataTable)).CompareTo( _
+            Depth(t2, New System.Collections.Generic.List(Of DataTable)))
+      End Function
+
+      Private Function Depth(ByVal table As DataTable, ByVal path As System.Collections.Generic.List(Of DataTable)) As Integer
+         If path.Contains(table) Then Return 0
+         path.Add(table)
+         Dim result As Integer = 0
+         For Each relation As DataRelation In table.ParentRelations
+            result = Math.Max(result, Depth(relation.ParentTable, path) + 1)
+         Next
+         path.Remove(table)
+         Return result
       End Function
 
       Private Function CheckRelation(ByVal tableParent As DataTable, ByVal tableChild As DataTable) As Boolean
@@ -76,17 +88,35 @@ Public Class Database
       Private _tableSchema As DataTable
       Private _pk_tableName As String
       Private _fk_tableName As String
+      Private _visited As New System.Collections.Hashtable
 
       Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
          Dim t1 As DataTable = CType(x, DataTable)
          Dim t2 As DataTable = CType(y, DataTable)
          If t1 Is t2 Then Return 0
-         If CheckRelation(t1.TableName, t2.TableName) Then
+         If Reaches(t1.TableName, t2.TableName) Then
             Return -1
-         ElseIf CheckRelation(t2.TableName, t1.TableName) Then
+         ElseIf Reaches(t2.TableName, t1.TableName) Then
             Return 1
          End If
-         Return 0
+         Return Depth(t1.TableName, New System.Collections.Generic.List(Of String)).CompareTo( _
+            Depth(t2.TableName, New System.Collections.Generic.List(Of String)))
+      End Function
+
+      Private Function Depth(ByVal tableName As String, ByVal path As System.Collections.Generic.List(Of String)) As Integer
+         If path.Contains(tableName.ToUpperInvariant) Then Return 0
+         path.Add(tableName.ToUpperInvariant)
+         Dim result As Integer = 0
+         For Each row As DataRow In _tableSchema.Select(String.Format(_fk_tableName & " ='{0}'", tableName))
+            result = Math.Max(result, Depth(row.Item(_pk_tableName).ToString, path) + 1)
+         Next
+         path.Remove(tableName.ToUpperInvariant)
+         Return result
+      End Function
+
+      Private Function Reaches(ByVal tableParentName As String, ByVal tableChildName As String) As Boolean
+         _visited.Clear()
+         Return CheckRelation(tableParentName, tableChildName)
       End Function
 
       ''' <summary>
@@ -94,6 +124,10 @@ Public Class Database
       ''' tableChildName is a direct child of tableParentName, or a child at any deeper level.
       ''' </summary>
       Private Function CheckRelation(ByVal tableParentName As String, ByVal tableChildName As String) As Boolean
+         ' A table already searched in this call is not searched again, so a cycle of foreign
+         ' keys cannot recurse forever.
+         If _visited.Contains(tableParentName.ToUpperInvariant) Then Return False
+         _visited.Add(tableParentName.ToUpperInvariant, Nothing)
          Dim dr As DataRow()
          ' _pk_tableName names the column that holds the referenced (parent) table, and
          ' _fk_tableName names the column that holds the referencing (child) table.
@@ -438,8 +472,6 @@ Public Class Database
          p.DbType = DbType.Decimal
       ElseIf TypeOf value Is Double Then
          p.DbType = DbType.Double
-      ElseIf TypeOf value Is Date Then
-         p.DbType = DbType.Date
       ElseIf TypeOf value Is DateTime Then
          p.DbType = DbType.DateTime
       ElseIf TypeOf value Is TimeSpan Then
@@ -488,8 +520,6 @@ Public Class Database
                      p.DbType = DbType.Decimal
                   ElseIf TypeOf value Is Double Then
                      p.DbType = DbType.Double
-                  ElseIf TypeOf value Is Date Then
-                     p.DbType = DbType.Date
                   ElseIf TypeOf value Is DateTime Then
                      p.DbType = DbType.DateTime
                   ElseIf TypeOf value Is TimeSpan Then
@@ -712,11 +742,12 @@ Public Class Database
                   End If
                   If table.PrimaryKey(c).DataType Is GetType(String) Then
                      filter.AppendFormat(CultureInfo.CurrentCulture, _
-                        " {0} = '{1}'", table.PrimaryKey(c).ColumnName, primaryKey(c).ToString)
+                        " {0} = '{1}'", table.PrimaryKey(c).ColumnName, primaryKey(c).ToString.Replace("'", "''"))
                   ElseIf table.PrimaryKey(c).DataType Is GetType(Date) Then
                      If _connectionType = ManagedCollectionTypes.OleDb OrElse _connectionType = ManagedCollectionTypes.SqlServer Then
                         filter.AppendFormat(CultureInfo.CurrentCulture, _
-                           " {0} = #{1}#", table.PrimaryKey(c).ColumnName, primaryKey(c).ToString)
+                           " {0} = #{1}#", table.PrimaryKey(c).ColumnName, _
+                           Convert.ToDateTime(primaryKey(c), CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture))
                      ElseIf _connectionType = ManagedCollectionTypes.MySQL_5 Then
                         filter.AppendFormat(CultureInfo.CurrentCulture, _
                            " {0} = '{1}'", table.PrimaryKey(c).ColumnName, primaryKey(c).ToString)
@@ -1123,8 +1154,9 @@ Public Class Database
             result = _command.ExecuteScalar()
          Catch exCommand As SystemException
             Throw New ApplicationException(exCommand.Message & vbCrLf & _command.CommandText)
+         Finally
+            If savedState = ConnectionState.Closed Then _connection.Close()
          End Try
-         If savedState = ConnectionState.Closed Then _connection.Close()
 
          exists = Not result Is Nothing
       Catch x As SystemException
@@ -1147,8 +1179,9 @@ Public Class Database
             result = _command.ExecuteScalar
          Catch exCommand As SystemException
             Throw New ApplicationException(exCommand.Message & vbCrLf & _command.CommandText)
+         Finally
+            If savedState = ConnectionState.Closed Then _connection.Close()
          End Try
-         If savedState = ConnectionState.Closed Then _connection.Close()
          exists = Not result Is Nothing
       Catch x As SystemException
          Throw New ApplicationException(x.Message)
@@ -1174,7 +1207,7 @@ Public Class Database
       Dim filter As String = GetTableFilterByPrimaryKey(table, primaryKey)
       If results = 0 Then
          Return New DataRow() {}
-      ElseIf results = 1 Then
+      ElseIf results = 1 AndAlso Not primaryKey Is Nothing AndAlso Array.IndexOf(primaryKey, Nothing) < 0 Then
          Dim x(0) As DataRow
          ' With exactly one row fetched, Find needs a value for every key column. A partial key
          ' goes through the Select filter below.
@@ -1321,6 +1354,7 @@ Public Class Database
          Dim cmds As String() = comments.ToString.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
          MutexWait()
          savedState = _connection.State
+         _command.Transaction = Nothing
          If _connection.State = ConnectionState.Closed Then _connection.Open()
          ' The transaction is set on the shared command, so every statement in the loop runs
          ' inside it.
@@ -1336,7 +1370,7 @@ Public Class Database
          _command.Transaction.Commit()
          ClearCommand()
       Catch x As SystemException
-         _command.Transaction.Rollback()
+         If Not _command.Transaction Is Nothing Then _command.Transaction.Rollback()
          Throw New ApplicationException(x.Message & vbCrLf _
             & _command.CommandText)
       Finally
@@ -1368,8 +1402,6 @@ Public Class Database
          p.DbType = DbType.Decimal
       ElseIf TypeOf value Is Double Then
          p.DbType = DbType.Double
-      ElseIf TypeOf value Is Date Then
-         p.DbType = DbType.Date
       ElseIf TypeOf value Is DateTime Then
          p.DbType = DbType.DateTime
       ElseIf TypeOf value Is TimeSpan Then
@@ -1436,6 +1468,7 @@ Public Class Database
    Private Sub Update(ByVal tables() As DataTable, ByVal updateSource As Boolean)
       Dim abortOperation As Boolean = False
       Dim updateBuilder As Exception = Nothing
+      Dim transactionActive As Boolean = False
       Try
          MutexWait()
          _RowUpdatedEventArgs = Nothing
@@ -1482,6 +1515,7 @@ Public Class Database
 
          ConnectionOpen()
          _command.Transaction = _connection.BeginTransaction
+         transactionActive = True
          Dim index2 As Integer = 0
          Do
             Dim updatingTable As DataTable = originalTables(index2)
@@ -1509,6 +1543,7 @@ Public Class Database
          Else
             _command.Transaction.Rollback()
          End If
+         transactionActive = False
 
          ' The connection is closed here whether or not it was open before Update was called.
          _connection.Close()
@@ -1552,7 +1587,12 @@ Public Class Database
       Catch x As SystemException
          Throw New ApplicationException(x.Message)
       Finally
-         MutexRelease()
+         Try
+            If transactionActive Then _command.Transaction.Rollback()
+         Finally
+            If transactionActive Then _connection.Close()
+            MutexRelease()
+         End Try
       End Try
 
    End Sub
@@ -1726,18 +1766,19 @@ Public Class Database
    ''' </summary>
    Private Function GetColumnsInfo(ByVal tableName As String) As DataTable
       Dim columnsInfo As DataTable = Nothing
+      Dim savedState As ConnectionState = _connection.State
       If _connectionType = ManagedCollectionTypes.SqlServer Then
          Dim sql As String
          ConnectionOpen()
          sql = "SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = @{0}"
          columnsInfo = ExecuteQuery(sql, tableName)
          columnsInfo.TableName = "COLUMNS"
-         ConnectionClose()
+         If savedState = ConnectionState.Closed Then ConnectionClose()
       ElseIf _connectionType = ManagedCollectionTypes.OleDb Then
          Dim conn As OleDbConnection = CType(_connection, OleDbConnection)
          ConnectionOpen()
          columnsInfo = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tableName, Nothing})
-         ConnectionClose()
+         If savedState = ConnectionState.Closed Then ConnectionClose()
          columnsInfo.TableName = "COLUMNS"
       ElseIf _connectionType = ManagedCollectionTypes.MySQL_5 Then
          Dim informationSchema As String = "Information_Schema"
@@ -1752,7 +1793,7 @@ Public Class Database
          columnsInfo = ExecuteQuery(sql, originalDB, tableName)
          columnsInfo.TableName = "COLUMNS"
          _connection.ChangeDatabase(originalDB)
-         ConnectionClose()
+         If savedState = ConnectionState.Closed Then ConnectionClose()
       End If
       Return columnsInfo
    End Function

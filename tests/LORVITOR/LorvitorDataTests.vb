@@ -48,6 +48,9 @@ Public Class LorvitorDataTests
     Public Sub ExecuteNonQueryCountsRowsAndFirstAvailableValueFollowsMax()
         Assert.Equal(2, _db.ExecuteNonQuery("UPDATE lv_item SET qty = qty + 1 WHERE qty > @{0}", 5))
         Assert.Equal(8, _db.ExecuteScalar(Of Integer)("SELECT qty FROM lv_item WHERE id = @{0}", 2).Value)
+        ' A date parameter keeps its time.
+        Dim d As New Date(2024, 3, 4, 5, 6, 7)
+        Assert.Equal(d, CDate(_db.ExecuteScalar("SELECT CAST(@{0} AS DATETIME)", d)))
         Assert.Equal(4, Utils.GetFirstAvailableValue(_db, "lv_item", "id"))
         _db.ExecuteNonQuery("DELETE FROM lv_item")
         Assert.Equal(1, Utils.GetFirstAvailableValue(_db, "lv_item", "id"))
