@@ -108,7 +108,7 @@ Public MustInherit Class STRequest
 
 
         '4) Funzione o Comando
-        If Command > 0 Then
+        If Command >= 0 Then
             tempArray = ByteToASCII(CByte(Command))
             Array.Copy(tempArray, 0, raw_res, raw_idx, tempArray.Length)
             raw_idx += tempArray.Length
