@@ -36,7 +36,7 @@ Public MustInherit Class STResponse
         raw = tempRaw.ToArray()
 
         'M# e M# caratteri esadecimali + Start Of Text + Ind1 + Ind2 + Checksum + !Checksum + Carattere EOT
-        If raw.Length Mod 2 = 0 AndAlso raw.Length >= 11 Then
+        If raw.Length Mod 2 = 0 AndAlso raw.Length >= 10 Then
         Else
             Throw New Exception("STResponse.OnConvertRawFormatToData: il vettore ricevuto come argomento non sembra essere una pacchetto valido")
         End If
@@ -46,8 +46,8 @@ Public MustInherit Class STResponse
         Dim res() As Byte
         checksum = 0
         ' An n-byte frame carries (n - 10) / 2 payload bytes. With the even-length check that
-        ' means at least 12 bytes, and 14 bytes give ReDim res(1), which is two bytes.
-        If raw.Length = 11 Then
+        ' means at least 10 bytes, and 14 bytes give ReDim res(1), which is two bytes.
+        If raw.Length = 10 Then
             'Caso di comando senza risposta
             ReDim res(-1)
         Else
