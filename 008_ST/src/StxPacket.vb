@@ -303,12 +303,12 @@ MustInherit Class Packet
             Throw New Exception("ASCIIToByte: il parametro b non può essere NULL")
         End If
 
-        f = b(startIndex + 1)
-        d = b(startIndex)
-
         If b.Length < startIndex + 2 Then
             Throw New Exception("ASCIIToByte: la lunghezza vel vettore b è troppo corta per procedere")
         End If
+
+        f = b(startIndex + 1)
+        d = b(startIndex)
 
         If f >= Asc("0") AndAlso f <= Asc("9") Then
             c = f - Asc("0")

@@ -47,12 +47,12 @@ Module Utils
 
         If b Is Nothing Then Throw New System.NullReferenceException("ASCIIToByte: il parametro b non può essere NULL")
 
+        If b.Length < startIndex + 2 Then Throw New Exception("ASCIIToByte: la lunghezza vel vettore b è troppo corta per procedere")
+
         ' b(startIndex) is the high nibble. Only '0' to '9' and uppercase 'A' to 'F' are accepted,
         ' so lowercase hex throws.
         c = b(startIndex + 1)
         out = b(startIndex)
-
-        If b.Length < startIndex + 2 Then Throw New Exception("ASCIIToByte: la lunghezza vel vettore b è troppo corta per procedere")
 
         If c >= Convert.ToByte("30", 16) AndAlso c <= Convert.ToByte("39", 16) Then
             low = CByte(c - Convert.ToByte("30", 16))
