@@ -9,4 +9,4 @@ mysql -e "CREATE DATABASE IF NOT EXISTS obraria;
   GRANT ALL ON obraria.* TO 'obraria'@'localhost';
   GRANT ALL ON obraria.* TO 'obraria'@'127.0.0.1';"
 # The program's tables.
-mysql obraria < "$(dirname "$0")/../001_Test/src/Database.sql"
+mysql obraria < "$(dirname "$0")/../Test/src/Database.sql"

@@ -1,4 +1,4 @@
-' Stand-in for the MDA terminals, written from the driver (004_MDA): it is not a terminal. For
+' Stand-in for the MDA terminals, written from the driver (MDA): it is not a terminal. For
 ' each address on the line it keeps the state a terminal keeps (clock, records, download
 ' pointer, keys, siren times, texts, working days, errors) and answers the driver's XML
 ' requests from it: <ans> with the value, or <exception> for a request it refuses (bad CRC,

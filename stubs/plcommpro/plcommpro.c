@@ -1,7 +1,7 @@
 /*
- * STAND-IN for the access panels' native SDK library plcommpro (used by 002_C3/src/Plcommpro.vb).
+ * STAND-IN for the access panels' native SDK library plcommpro (used by C3/src/Plcommpro.vb).
  * It is not the vendor's library: it keeps, in this process, the panels it plays and answers the
- * calls C3 makes over their state. Built by 002_C3/src/C3.vbproj into libplcommpro.so beside C3.dll,
+ * calls C3 makes over their state. Built by C3/src/C3.vbproj into libplcommpro.so beside C3.dll,
  * which Mono loads for the name "plcommpro.dll".
  *
  * - A panel lives at a local address (loopback or an address of this machine) and a port: Connect
