@@ -1,4 +1,0 @@
-Partial Public Class ExampleForm
-    Inherits System.Windows.Forms.Form
-
-End Class
