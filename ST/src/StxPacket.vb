@@ -294,7 +294,6 @@ MustInherit Class Packet
     ''' A-F are accepted, e.g. "3F" gives 63.
     ''' </summary>
     Protected Shared Function ASCIIToByte(ByVal b() As Byte, ByVal startIndex As Integer) As Byte
-        Static tmp(1) As Byte
         Dim c, d As Byte
         Dim f As Byte
         Dim h As Byte
