@@ -109,6 +109,8 @@ Public MustInherit Class Device
     Public Function SendRequest(ByVal req As Request) As Response
         Dim res As Response = Nothing
         If req Is Nothing Then Return New ExceptionResponse(New NullReferenceException("l'argomento req non può essere NULL"))
+        ' A handler run by DoEvents below must not replace the worker of the request in progress.
+        If _bw IsNot Nothing Then Return New ExceptionResponse(New InvalidOperationException("Una richiesta è già in corso sul dispositivo"))
 
         ' The connection is closed in Finally only if this call opened it. A caller that connected
         ' first keeps the connection across requests.
@@ -188,6 +190,7 @@ Public MustInherit Class Device
     Public Function SendRequestV2(ByVal req As Request) As Response
         Dim res As Response = Nothing
         If req Is Nothing Then Return New ExceptionResponse(New NullReferenceException("l'argomento req non può essere NULL"))
+        If _bw IsNot Nothing Then Return New ExceptionResponse(New InvalidOperationException("Una richiesta è già in corso sul dispositivo"))
 
         Dim wasConnected As Boolean = Me.Connected
         Try

@@ -209,11 +209,8 @@ Partial Public Class ExampleForm
         Dim result As String = ""
         BeginCommand()
         Try
-            If stk.ClearPointers() Then
-                result = "Azzeramento puntatori eseguito con successo"
-            Else
-                result = "Errore eseguendo il comando"
-            End If
+            ' The STK50 has no command that clears its keys.
+            result = "Non ancora implementato"
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -234,12 +234,12 @@ Partial Public Class ExampleForm
 
         Try
 
-            Dim wed As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, New String() {"13:00 - 18:59"})
-            Dim sunsat As TimeSlot = New TimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
-            If dev.SetProtection(New TimeSlot() {sunsat, wed}) Then
+            Dim wed As LevelTimeSlot = New LevelTimeSlot(ST.STA50.Enums.DayOfWeek.MONDAY Or ST.STA50.Enums.DayOfWeek.TUESDAY Or ST.STA50.Enums.DayOfWeek.WEDNESDAY Or ST.STA50.Enums.DayOfWeek.THURSDAY Or ST.STA50.Enums.DayOfWeek.FRIDAY, 1, New String() {"13:00 - 18:59"})
+            Dim sunsat As LevelTimeSlot = New LevelTimeSlot(ST.STA50.Enums.DayOfWeek.SATURDAY Or ST.STA50.Enums.DayOfWeek.SUNDAY, 1, New String() {"0:00 - 7:29", "12:30 - 13:29", "18:30 - 23:59"})
+            If dev.SetLevels(New LevelTimeSlot() {sunsat, wed}) Then
                 msg = "Operazione conclusa con successo"
             Else
-                msg = "Errore inviando i le fasce orarie di protezione"
+                msg = "Errore inviando le fasce orarie di livello"
             End If
 
         Catch ex As Exception

@@ -90,4 +90,28 @@ Public Class StartTests
         listener.Stop()
     End Sub
 
+    <Fact>
+    Public Sub Sta50LevelAndStk50KeyButtonsSendNoOtherCommand()
+        Dim term As New Terminal.STTerminal
+        Dim listener = Terminal.Program.Listen(term, New IPEndPoint(IPAddress.Loopback, 0))
+        Run(New Test.AppSettings With {.DeviceType = GetType(ST.STA50.STA50Ethernet).AssemblyQualifiedName, .ReadTimeOut = 5000},
+            Sub(f)
+                Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
+                For Each handler In {"configChanged", "btnSTA50SetLevelTimeSlots_Click"}
+                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                Next
+                ' Level 1 on Monday is 13:00 - 18:59; the protection slots are untouched.
+                Assert.Equal(&H3FFC000000L, term.GetUnit(4, 1).Levels(0))
+                Assert.All(term.GetUnit(4, 1).Protection, Sub(p) Assert.Equal(0L, p))
+                ' The STK50 cannot clear its keys: its unread records stay.
+                Find(Of ComboBox)(f, "cmbDeviceType").SelectedValue = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
+                Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
+                For Each handler In {"configChanged", "btnSTK50ClearKeys_Click"}
+                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                Next
+                Assert.Equal(0, term.GetUnit(3, 1).ReadPointer)
+            End Sub)
+        listener.Stop()
+    End Sub
+
 End Class

@@ -236,6 +236,22 @@ Public Class DeviceTests
         listener.Stop()
     End Sub
 
+    ''' <summary>A UI handler that runs while SendRequest waits cannot send on the same device.</summary>
+    <Fact>
+    Public Sub RequestFromAHandlerDuringTheWaitIsRefused()
+        Dim listener = Upper()
+        Dim dev As New ProbeDevice(New SocketStream With {.HostName = "127.0.0.1", .Port = PortOf(listener)})
+        Dim nested As New List(Of Response)
+        Using c As New Control
+            Dim handle = c.Handle
+            c.BeginInvoke(New MethodInvoker(Sub() nested.AddRange({dev.SendRequest(New ProbeRequest("two")), dev.SendRequestV2(New ProbeRequest("three"))})))
+            Assert.Equal("ONE", Answer(dev.SendRequest(New ProbeRequest("one"))))
+        End Using
+        Assert.Equal(2, nested.Count)
+        Assert.All(nested, Sub(r) Assert.IsType(Of InvalidOperationException)(DirectCast(r, ExceptionResponse).Exception))
+        listener.Stop()
+    End Sub
+
     <Fact>
     Public Sub CarrierDropRaisesCDCChanged()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
