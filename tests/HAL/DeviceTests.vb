@@ -120,6 +120,8 @@ Public Class UpperTerminal
 
 End Class
 
+' The factory test rescans the drivers that the program's form lists: not beside the form's tests.
+<Collection("App")>
 Public Class DeviceTests
 
     Private Shared Function Upper() As TcpListener
@@ -241,9 +243,11 @@ Public Class DeviceTests
     Public Sub RequestFromAHandlerDuringTheWaitIsRefused()
         Dim listener = Upper()
         Dim dev As New ProbeDevice(New SocketStream With {.HostName = "127.0.0.1", .Port = PortOf(listener)})
-        Dim nested As New List(Of Response)
+        Dim nested As New List(Of Response), context = SynchronizationContext.Current
         Using c As New Control
             Dim handle = c.Handle
+            ' Creating it may have put the Windows Forms context on this test thread, which pumps no messages.
+            SynchronizationContext.SetSynchronizationContext(context)
             c.BeginInvoke(New MethodInvoker(Sub() nested.AddRange({dev.SendRequest(New ProbeRequest("two")), dev.SendRequestV2(New ProbeRequest("three"))})))
             Assert.Equal("ONE", Answer(dev.SendRequest(New ProbeRequest("one"))))
         End Using
