@@ -18,6 +18,13 @@ Public Class StartTests
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>Runs the form's handlers in turn, as their buttons would.</summary>
+    Private Shared Sub Press(ByVal f As Form, ByVal ParamArray handlers As String())
+        For Each handler In handlers
+            f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+        Next
+    End Sub
+
     ''' <summary>Shows the form started from the given settings, closes it and returns the settings it
     ''' saved; app.config is put back.</summary>
     Private Shared Function Run(ByVal settings As Test.AppSettings, ByVal work As Action(Of Form)) As Test.AppSettings
@@ -82,9 +89,7 @@ Public Class StartTests
             Sub(f)
                 ' The port typed in, then the download and save buttons.
                 Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(port)
-                For Each handler In {"configChanged", "btnSTK50Download_Click", "btnSTK50SaveDownloadedDataToDatabase_Click"}
-                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
-                Next
+                Press(f, "configChanged", "btnSTK50Download_Click", "btnSTK50SaveDownloadedDataToDatabase_Click")
                 Assert.EndsWith("3 records salvati", Find(Of TextBox)(f, "txtBuffers").Text)
             End Sub)
         listener.Stop()
@@ -94,21 +99,18 @@ Public Class StartTests
     Public Sub Sta50LevelAndStk50KeyButtonsSendNoOtherCommand()
         Dim term As New Terminal.STTerminal
         Dim listener = Terminal.Program.Listen(term, New IPEndPoint(IPAddress.Loopback, 0))
+        Dim port = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
         Run(New Test.AppSettings With {.DeviceType = GetType(ST.STA50.STA50Ethernet).AssemblyQualifiedName, .ReadTimeOut = 5000},
             Sub(f)
-                Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
-                For Each handler In {"configChanged", "btnSTA50SetLevelTimeSlots_Click"}
-                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
-                Next
+                Find(Of MaskedTextBox)(f, "txtEthPort").Text = port
+                Press(f, "configChanged", "btnSTA50SetLevelTimeSlots_Click")
                 ' Level 1 on Monday is 13:00 - 18:59; the protection slots are untouched.
                 Assert.Equal(&H3FFC000000L, term.GetUnit(4, 1).Levels(0))
                 Assert.All(term.GetUnit(4, 1).Protection, Sub(p) Assert.Equal(0L, p))
                 ' The STK50 cannot clear its keys: its unread records stay.
                 Find(Of ComboBox)(f, "cmbDeviceType").SelectedValue = GetType(ST.STK50.STK50Ethernet).AssemblyQualifiedName
-                Find(Of MaskedTextBox)(f, "txtEthPort").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
-                For Each handler In {"configChanged", "btnSTK50ClearKeys_Click"}
-                    f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
-                Next
+                Find(Of MaskedTextBox)(f, "txtEthPort").Text = port
+                Press(f, "configChanged", "btnSTK50ClearKeys_Click")
                 Assert.Equal(0, term.GetUnit(3, 1).ReadPointer)
             End Sub)
         listener.Stop()
